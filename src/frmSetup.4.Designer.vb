@@ -1,0 +1,56 @@
+Partial Class frmSetup
+    Inherits System.Windows.Forms.Form
+
+    Private WithEvents txtServerPassword As System.Windows.Forms.TextBox
+    Private WithEvents txtServerLoginID As System.Windows.Forms.TextBox
+    Private WithEvents lbPassword As System.Windows.Forms.Label
+    Private WithEvents lblTargetlLoginID As System.Windows.Forms.Label
+    Private WithEvents lblTargetServer As System.Windows.Forms.Label
+    Friend WithEvents btnServerSignonTest As System.Windows.Forms.Button
+    Friend WithEvents TabSQLDatabases As System.Windows.Forms.TabPage
+    Private WithEvents grpSqlDBTarget As System.Windows.Forms.GroupBox
+    Friend WithEvents btnBrowseSQLFile As System.Windows.Forms.Button
+    Private WithEvents txtSQLFile As System.Windows.Forms.TextBox
+    Private WithEvents lblSQLFile As System.Windows.Forms.Label
+    Friend WithEvents btnBrowseSQLDevice As System.Windows.Forms.Button
+    Private WithEvents txtSQLDevice As System.Windows.Forms.TextBox
+    Private WithEvents lblSQLDevice As System.Windows.Forms.Label
+    Friend WithEvents btnSQLServerSignonTest As System.Windows.Forms.Button
+    Private WithEvents cboSQLDatabaseName As System.Windows.Forms.ComboBox
+    Private WithEvents cboSQLServerName As System.Windows.Forms.ComboBox
+    Private WithEvents lblSQLDatabase As System.Windows.Forms.Label
+    Private WithEvents txtSQLServerPassword As System.Windows.Forms.TextBox
+    Private WithEvents txtSQLServerLoginID As System.Windows.Forms.TextBox
+    Private WithEvents lbSQLPassword As System.Windows.Forms.Label
+    Private WithEvents lbSQLLoginID As System.Windows.Forms.Label
+    Private WithEvents lblSQLServer As System.Windows.Forms.Label
+    Friend WithEvents LstSqlDB As System.Windows.Forms.ListBox
+    Friend WithEvents btnSqlDB_Add As System.Windows.Forms.Button
+    Friend WithEvents btnSQLDB_Remove As System.Windows.Forms.Button
+    Friend WithEvents lblAccpacDB As System.Windows.Forms.Label
+    Friend WithEvents chkUseFastDbTools As CheckBox
+    Friend WithEvents btnAccpacDB_New As Button
+    Friend WithEvents btnSqlDB_New As Button
+    Friend WithEvents grpFastDBLoadCredentials As GroupBox
+    Friend WithEvents cboAccpacLoginDB As ComboBox
+    Friend WithEvents cboAccpacDB_add As ComboBox
+    Private WithEvents grpFastDBCheckTarget As GroupBox
+    Friend WithEvents cboIntegrityCompany_Add As ComboBox
+    Friend WithEvents grpFastDBCheckCredentials As GroupBox
+    Private WithEvents lblTargetIntegrityServer As Label
+    Private WithEvents cboIntegrityServerName As ComboBox
+    Private WithEvents lblTargetlIntegrityLoginID As Label
+    Private WithEvents txtIntegrityServerLoginID As TextBox
+    Private WithEvents cboIntegrityDatabaseName As ComboBox
+    Private WithEvents lblIntegrityDatabase As Label
+    Friend WithEvents btnIntegrityServerSignonTest As Button
+    Private WithEvents txtIntegrityServerPassword As TextBox
+    Private WithEvents Label9 As Label
+    Friend WithEvents btnIntegrityAccpacDB_New As Button
+    Friend WithEvents chkUseFastDbCheck As CheckBox
+    Friend WithEvents lblIntegrityDB As Label
+    Friend WithEvents btnIntegrityCompany_Add As Button
+    Friend WithEvents btnIntegrityCompany_Remove As Button
+    Friend WithEvents chkKeepDownloadFiles As CheckBox
+    Friend WithEvents ArchiveToolStripMenuItem As ToolStripMenuItem
+End Class
