@@ -1,4 +1,4 @@
-Imports TaiRox.AccpacAPI
+Imports LansaTra.AccpacAPI
 Imports System.Windows.Forms
 
 ''' <summary>

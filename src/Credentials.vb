@@ -1,4 +1,4 @@
-Imports TaiRox.DBToolsLib
+Imports LansaTra.DBToolsLib
 
 <Reflection.Obfuscation(Exclude:=True, ApplyToMembers:=True)>
 Public Class Credentials

@@ -45,6 +45,10 @@ Public Class LicenseInformation
     Public Sub AddProductCode(ByVal sProductCode As String)
         If (Not String.IsNullOrWhiteSpace(sProductCode) AndAlso Not _dProductCodes.ContainsKey(sProductCode)) Then _dProductCodes.Add(sProductCode, sProductCode)
     End Sub
+
+    Public Function HasProductCode(ByVal sProductCode As String) As Boolean
+        Return sProductCode IsNot Nothing AndAlso _dProductCodes.ContainsKey(sProductCode)
+    End Function
 #End Region
 
 #Region "Instance Properties"

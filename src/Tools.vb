@@ -3,7 +3,7 @@ Imports Microsoft.SqlServer.Management.Smo
 Imports Microsoft.SqlServer.Management.Common
 Imports Microsoft.Win32
 Imports System.Data.SqlClient
-Imports TaiRox
+Imports LansaTra
 
 Public Class Tools
 

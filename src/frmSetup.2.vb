@@ -27,9 +27,9 @@ Partial Public Class frmSetup
 #Region "Form variables"
 
     Private _bAccpacApiLoaded As Boolean = False
-    Private ReadOnly _dFastDbLoadCredentials As New Dictionary(Of String, Credentials)
-    Private ReadOnly _dFastDbCheckCredentials As New Dictionary(Of String, Credentials)
-    Private ReadOnly _dMssqlDatabases As New Dictionary(Of String, MSSQLDatabase)
+    Private _dFastDbLoadCredentials As New Dictionary(Of String, Credentials)
+    Private _dFastDbCheckCredentials As New Dictionary(Of String, Credentials)
+    Private _dMssqlDatabases As New Dictionary(Of String, MSSQLDatabase)
     Private ReadOnly _orgInfo As New Dictionary(Of String, OrgInfo)
 
 #End Region

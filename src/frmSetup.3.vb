@@ -469,7 +469,7 @@ Partial Public Class frmSetup
             _myTools.LogIt(sMsg, EventLogEntryType.Error)
             If _mySettings.Setup = False Then _myTools.WriteToEventLog(sMsg, Application.ProductName, EventLogEntryType.Error, "Application")
             Return False         'the license is no longer any good...we have to quit
-        ElseIf _licenseInformation.Expired Then
+        ElseIf _licenseInformation.Expired(0) Then
             sMsg = String.Format(My.Resources.ERROR_LICENSE_EXPIRED, _mySettings.ProductName)
             _myTools.LogIt(sMsg, EventLogEntryType.Error)
             If _mySettings.Setup = False Then _myTools.WriteToEventLog(sMsg, Application.ProductName, EventLogEntryType.Error, "Application")

@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 Imports System.IO
 Imports Microsoft.Win32
 
-Imports TaiRox.AccpacAPI
+Imports LansaTra.AccpacAPI
 Imports Microsoft.Win32.TaskScheduler
 
 Partial Public Class frmSetup
@@ -323,7 +323,7 @@ Partial Public Class frmSetup
     ''' <summary>
     ''' The results are only read here and never changed.
     ''' </summary>
-    Private Sub LogIntegrityErrors(ByRef testResults As TaiRox.DBTestLib.TestResults)
+    Private Sub LogIntegrityErrors(ByRef testResults As LansaTra.DBTestLib.TestResults)
         Dim totalErrorsAdded As Integer = testResults.totalErrors
         Dim totalWarningsAdded As Integer = testResults.totalWarnings
 
@@ -384,7 +384,7 @@ Partial Public Class frmSetup
                 Dim CheckFile As String
                 Dim stpwInteg As New Stopwatch
                 Dim checkAll As Boolean
-                Dim testResults As TaiRox.DBTestLib.TestResults
+                Dim testResults As LansaTra.DBTestLib.TestResults
 
                 If _myTools.CancelButtonPressed() Then
                     ' Cancel stops the remaining checks only; Backup still goes on to archive
@@ -396,7 +396,7 @@ Partial Public Class frmSetup
                 CheckFile = _myTools.IntegrityCheckFilePath(orgIDs(j))
 
                 checkAll = True
-                testResults = New TaiRox.DBTestLib.TestResults
+                testResults = New LansaTra.DBTestLib.TestResults
 
                 ' Removing any old check file means File.Exists below is true only for a file
                 ' written by this check.

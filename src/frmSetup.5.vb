@@ -6,7 +6,7 @@ Imports System.Net.Mail
 Imports System.Security
 Imports System.Windows.Forms
 Imports System.Xml.Serialization
-Imports TaiRox.SQL
+Imports LansaTra.SQL
 
 Partial Public Class frmSetup
 	Inherits System.Windows.Forms.Form

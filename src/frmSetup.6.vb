@@ -6,10 +6,6 @@ Imports System.Xml.Serialization
 Partial Public Class frmSetup
     Inherits System.Windows.Forms.Form
 
-    Private Property FastDbLoadCredentials As List(Of Credentials)
-    Private Property FastDbCheckCredentials As List(Of Credentials)
-    Private Property MssqlServerDatabases As List(Of MSSQLDatabase)
-
     Private Sub txtFileSize_KeyDown(sender As Object, e As KeyEventArgs) Handles txtFileSize.KeyDown
         'Was a valid number or backspace was pressed
         IsKeyNonNumeric(e.KeyCode)
@@ -216,7 +212,7 @@ Partial Public Class frmSetup
         Try
             ' Opens the file with its associated program. Any failure is shown in a message
             ' instead of propagating.
-            Process.Start(UserGuidePath())
+            System.Diagnostics.Process.Start(UserGuidePath())
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, Text)
         End Try

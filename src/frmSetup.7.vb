@@ -9,9 +9,9 @@ Imports System.Runtime.InteropServices
 Imports System.Windows.Forms
 Imports System.Drawing
 Imports System.ComponentModel
-Imports TaiRox.AccpacAPI
-Imports TaiRox.DBToolsLib
-Imports TaiRox.DBTestLib
+Imports LansaTra.AccpacAPI
+Imports LansaTra.DBToolsLib
+Imports LansaTra.DBTestLib
 Imports Microsoft.Win32
 
 #End Region
@@ -163,6 +163,8 @@ Partial Public Class frmSetup
 #End Region
 
 #Region " Properties "
+
+    Private Delegate Function D(Of T)() As T
 
     Private Property AccpacIsLoaded As Boolean
         Get

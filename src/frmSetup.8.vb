@@ -1,7 +1,7 @@
 Imports System.IO
-Imports TaiRox.AccpacAPI
-Imports TaiRox.DBToolsLib
-Imports TaiRox.DBTestLib
+Imports LansaTra.AccpacAPI
+Imports LansaTra.DBToolsLib
+Imports LansaTra.DBTestLib
 
 Partial Public Class frmSetup
     Inherits System.Windows.Forms.Form
@@ -62,7 +62,7 @@ Partial Public Class frmSetup
                     txtServerLoginID.Text = info.User
                     cboDatabaseName.Text = info.Database
                     cboAccpacDBRestoreAs.Text = cboAccpacDB_add.Text
-                    cboFormat.Text = TaiRox.DBToolsLib.Dataset.DataFormat.csv.ToString
+                    cboFormat.Text = LansaTra.DBToolsLib.Dataset.DataFormat.csv.ToString
                 End If
             End If
         End If
@@ -214,7 +214,7 @@ Partial Public Class frmSetup
     Private Sub cboIntegrityDatabaseName_DropDown(sender As System.Object, e As System.EventArgs) Handles cboIntegrityDatabaseName.DropDown
         Try
             cboIntegrityDatabaseName.Items.Clear()
-            For Each databaseName As String In GetDatabases(cboIntegrityServerName.Text, txtIntegrityServerLoginID.Text, txtIntegrityServerPassword.Text)
+            For Each databaseName As String In DatabaseNames(cboIntegrityServerName.Text, txtIntegrityServerLoginID.Text, txtIntegrityServerPassword.Text)
                 cboIntegrityDatabaseName.Items.Add(databaseName)
             Next
         Catch ex As Exception

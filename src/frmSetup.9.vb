@@ -198,7 +198,7 @@ Partial Public Class frmSetup
             Exit Sub
         End If
 
-        Process.Start("taskschd.msc", "/s")
+        System.Diagnostics.Process.Start("taskschd.msc", "/s")
     End Sub
 
     Private Sub btnCreateScheduledTask_Click(sender As Object, e As EventArgs) Handles btnCreateScheduledTask.Click

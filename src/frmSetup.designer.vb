@@ -178,7 +178,7 @@ Partial Class frmSetup
         Me.UserGuideToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.LicenseInformationToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.toolStripSeparator1 = New System.Windows.Forms.ToolStripSeparator()
-        Me.TaiRoxSoftwareIncHomePageToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.LansaTraSoftwareIncHomePageToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.AboutToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.CheckForProductUpdatesToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.btnProcess = New System.Windows.Forms.Button()
@@ -2105,7 +2105,7 @@ Partial Class frmSetup
         '
         'HelpToolStripMenuItem
         '
-        Me.HelpToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.UserGuideToolStripMenuItem, Me.LicenseInformationToolStripMenuItem, Me.toolStripSeparator1, Me.TaiRoxSoftwareIncHomePageToolStripMenuItem, Me.AboutToolStripMenuItem, Me.CheckForProductUpdatesToolStripMenuItem})
+        Me.HelpToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.UserGuideToolStripMenuItem, Me.LicenseInformationToolStripMenuItem, Me.toolStripSeparator1, Me.LansaTraSoftwareIncHomePageToolStripMenuItem, Me.AboutToolStripMenuItem, Me.CheckForProductUpdatesToolStripMenuItem})
         Me.HelpToolStripMenuItem.Name = "HelpToolStripMenuItem"
         Me.HelpToolStripMenuItem.Size = New System.Drawing.Size(44, 22)
         Me.HelpToolStripMenuItem.Text = "&Help"
@@ -2127,11 +2127,11 @@ Partial Class frmSetup
         Me.toolStripSeparator1.Name = "toolStripSeparator1"
         Me.toolStripSeparator1.Size = New System.Drawing.Size(185, 6)
         '
-        'TaiRoxSoftwareIncHomePageToolStripMenuItem
+        'LansaTraSoftwareIncHomePageToolStripMenuItem
         '
-        Me.TaiRoxSoftwareIncHomePageToolStripMenuItem.Name = "TaiRoxSoftwareIncHomePageToolStripMenuItem"
-        Me.TaiRoxSoftwareIncHomePageToolStripMenuItem.Size = New System.Drawing.Size(188, 22)
-        Me.TaiRoxSoftwareIncHomePageToolStripMenuItem.Text = "Contoso Home Page"
+        Me.LansaTraSoftwareIncHomePageToolStripMenuItem.Name = "LansaTraSoftwareIncHomePageToolStripMenuItem"
+        Me.LansaTraSoftwareIncHomePageToolStripMenuItem.Size = New System.Drawing.Size(188, 22)
+        Me.LansaTraSoftwareIncHomePageToolStripMenuItem.Text = "Contoso Home Page"
         '
         'AboutToolStripMenuItem
         '

@@ -652,6 +652,12 @@ Namespace My.Resources
             End Get
         End Property
 
+        Friend ReadOnly Property MSG_GET_DATABASES_FAILED() As String
+            Get
+                Return ResourceManager.GetString("MSG_GET_DATABASES_FAILED", resourceCulture)
+            End Get
+        End Property
+
         Friend ReadOnly Property MSG_INTEGRITY_CHECK_SKIPPED() As String
             Get
                 Return ResourceManager.GetString("MSG_INTEGRITY_CHECK_SKIPPED", resourceCulture)
