@@ -3,7 +3,7 @@
 # registry of their own. Extra arguments go to the xunit console runner (e.g. -method NAME).
 set -eu
 here=$(cd "$(dirname "$0")" && pwd)
-dotnet build "$here/tests/Tests.vbproj" -nologo -v q
+dotnet build "$here/tests/Tests.vbproj" -nologo -v q -clp:"NoSummary;ErrorsOnly"
 runner=$(ls "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
 scratch=$(mktemp -d)
 trap 'rm -rf "$scratch"' EXIT

@@ -76,7 +76,7 @@ Namespace AccpacCOMAPI
                 Throw New InvalidOperationException(fail)
             End If
             UserID = user.ToUpperInvariant()
-            CompanyID = companyId
+            Me.CompanyID = companyId
             IsOpened = True
         End Sub
 

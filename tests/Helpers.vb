@@ -159,7 +159,7 @@ Public Module Ui
         Return form
     End Function
 
-    Public Function Settings(form As frmSetup) As FastDatabaseManagementSettings
+    Public Function SettingsOf(form As frmSetup) As FastDatabaseManagementSettings
         Return GetPrivate(Of FastDatabaseManagementSettings)(form, "_mySettings")
     End Function
 

@@ -20,7 +20,7 @@ Public Class SettingsTests
         Assert.Equal(String.Format(FastDatabaseManagement.My.Resources.MSG_SAVE_XML, file), Assert.Single(prompts))
         Assert.DoesNotContain("s3cret", System.IO.File.ReadAllText(file))
         Dim second As frmSetup = OpenForm(file)
-        Dim read As FastDatabaseManagementSettings = Settings(second)
+        Dim read As FastDatabaseManagementSettings = SettingsOf(second)
         Assert.Equal("Nightly", read.JobName)
         Assert.Equal("Restore", read.Mode)
         Assert.Equal("s3cret", read.AccpacClearPassword)
