@@ -416,7 +416,7 @@ Namespace Chilkat
         End Function
 
         Friend Function ToMessage() As MailMessage
-            Dim message As New MailMessage With {.From = New MailAddress(FromAddress), .Subject = Subject, .Body = Body}
+            Dim message As New MailMessage With {.From = New MailAddress(FromAddress), .Subject = Subject, .Body = If(Body, String.Empty)}
             For Each address As String In _to
                 message.To.Add(address)
             Next
