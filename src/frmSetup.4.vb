@@ -154,7 +154,7 @@ Partial Public Class frmSetup
                     Dim directoryInfo As New DirectoryInfo(_mySettings.WorkingFolder)
 
                     'retreive a directory lising
-                    lstFileInfo = directoryInfo.GetFiles("*.*")
+                    lstFileInfo = directoryInfo.GetFiles("*.*").OrderBy(Function(f) f.Name, StringComparer.Ordinal).ToArray()
 
                     lstFailedFiles.Clear()
 

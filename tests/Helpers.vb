@@ -166,4 +166,15 @@ Public Module Ui
     Public Function Log(form As frmSetup) As String
         Return form.txtLog.Text
     End Function
+
+    Public Function ExitCode(form As frmSetup) As Integer
+        Return GetPrivate(Of FastDatabaseManagement.Tools)(form, "_myTools").ExitCode
+    End Function
+
+    ''' <summary>
+    ''' The run ended with exit code 0; otherwise fails showing the run's log.
+    ''' </summary>
+    Public Sub AssertSucceeded(form As frmSetup)
+        Assert.True(ExitCode(form) = 0, Log(form))
+    End Sub
 End Module

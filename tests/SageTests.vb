@@ -43,7 +43,7 @@ Public Class SageTests
         Dim form As frmSetup = BackupRun()
         Dim dump As String = SettingsOf(form).DumpFolder
 
-        Assert.Equal(0, Tools(form).ExitCode)
+        AssertSucceeded(form)
         For Each org As String In {"SAMINC", "SAMLTD"}
             Assert.Contains("CS0001.txt", File.ReadAllLines(Path.Combine(dump, org & ".DCT")))
             Assert.Equal(File.ReadAllText(Path.Combine(DataFolder(org), "CS0001.txt")), File.ReadAllText(Path.Combine(dump, org, "CS0001.txt")))
@@ -74,7 +74,7 @@ Public Class SageTests
         Dim form As frmSetup = OpenForm(settings)
         CallPrivate(form, "Restore")
 
-        Assert.Equal(0, Tools(form).ExitCode)
+        AssertSucceeded(form)
         Assert.Contains("Restoring SAMINC as SAMSYS.", Log(form))
         Assert.Equal(File.ReadAllText(Path.Combine(DataFolder("SAMINC"), "CS0001.txt")), File.ReadAllText(scratch))
         Assert.NotEqual(systemData, File.ReadAllText(scratch))

@@ -125,7 +125,7 @@ Public Class TransferTests
 
         Assert.False(Tools(form).DownloadWithRetry(down, name))
         Assert.Contains("The maximum wait of 0 minutes was reached.", Log(form))
-        Assert.Equal(0, Tools(form).ExitCode)
+        AssertSucceeded(form)
     End Sub
 
     <Fact>
