@@ -17,6 +17,10 @@ mkdir -p "$FTP_ROOT"
 pids=$!
 /usr/bin/python3 -m aiosmtpd -n -l "127.0.0.1:$SMTP_PORT" -c aiosmtpd.handlers.Mailbox "$MAIL_DIR" >"$scratch/smtp.log" 2>&1 &
 pids="$pids $!"
+export UPDATE_DIR="$scratch/updates" UPDATE_PORT=8089
+mkdir -p "$UPDATE_DIR" && cp "$here/stubs/latest-build.txt" "$UPDATE_DIR/"
+/usr/bin/python3 -m http.server "$UPDATE_PORT" --bind 127.0.0.1 --directory "$UPDATE_DIR" >"$scratch/updates.log" 2>&1 &
+pids="$pids $!"
 id "$SFTP_USER" >/dev/null 2>&1 || useradd -m "$SFTP_USER"
 echo "$SFTP_USER:$SFTP_PASSWORD" | chpasswd
 export SFTP_ROOT=$(getent passwd "$SFTP_USER" | cut -d: -f6)
@@ -36,7 +40,7 @@ CFG
 /usr/sbin/sshd -f "$scratch/sshd_config" -D -e >"$scratch/sshd.log" 2>&1 &
 pids="$pids $!"
 trap 'kill $pids 2>/dev/null; rm -rf "$scratch"' EXIT
-for port in "$FTP_PORT" "$SMTP_PORT" "$SFTP_PORT"; do
+for port in "$FTP_PORT" "$SMTP_PORT" "$SFTP_PORT" "$UPDATE_PORT"; do
   for _ in $(seq 50); do (exec 3<>"/dev/tcp/127.0.0.1/$port") 2>/dev/null && break; sleep 0.2; done
 done
 set +e

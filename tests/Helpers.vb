@@ -114,7 +114,7 @@ Public Module Ui
 
     ''' <summary>
     ''' Runs action; each modal dialog it opens is answered by the next handler (Cancel when none is
-    ''' left). Returns the dialogs' texts in order.
+    ''' left); a handler answering None is asked again later. Returns the dialogs' texts in order.
     ''' </summary>
     Public Function Answering(action As Action, ParamArray handlers() As Func(Of Form, DialogResult)) As List(Of String)
         Dim texts As New List(Of String)
@@ -123,10 +123,13 @@ Public Module Ui
             AddHandler timer.Tick, Sub()
                                        For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()
                                            If Not form.Modal OrElse seen.Contains(form) Then Continue For
+                                           Dim handler As Func(Of Form, DialogResult) = If(texts.Count < handlers.Length, handlers(texts.Count), Reply(DialogResult.Cancel))
+                                           Dim text As String = DialogText(form)
+                                           Dim result As DialogResult = handler(form)
+                                           If result = DialogResult.None Then Continue For
                                            seen.Add(form)
-                                           texts.Add(DialogText(form))
-                                           Dim handler As Func(Of Form, DialogResult) = If(texts.Count <= handlers.Length, handlers(texts.Count - 1), Reply(DialogResult.Cancel))
-                                           form.DialogResult = handler(form)
+                                           texts.Add(text)
+                                           form.DialogResult = result
                                        Next
                                    End Sub
             timer.Start()
