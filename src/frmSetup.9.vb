@@ -73,7 +73,7 @@ Partial Public Class frmSetup
             Exit Sub
         End If
         If String.IsNullOrEmpty(txtTaskName.Text) Then
-            MessageBox.Show(String.Format("In order to create a Scheduled Task the '{0}' cannot be blank.", txtTaskName.Text), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(String.Format("In order to create a Scheduled Task the '{0}' cannot be blank.", lblTaskName.Text), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
         ' ... check TextBoxes for information
