@@ -44,7 +44,7 @@ for port in "$FTP_PORT" "$SMTP_PORT" "$SFTP_PORT" "$UPDATE_PORT"; do
   for _ in $(seq 50); do (exec 3<>"/dev/tcp/127.0.0.1/$port") 2>/dev/null && break; sleep 0.2; done
 done
 set +e
-xvfb-run -a mono "$runner" "$here/tests/bin/Debug/net48/Tests.dll" -noshadow -parallel none -xml "$scratch/results.xml" "$@"
+xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "$here/tests/bin/Debug/net48/Tests.dll" -noshadow -parallel none -xml "$scratch/results.xml" "$@"
 code=$?
 set -e
 # The closing line in the plain form that CI reads.

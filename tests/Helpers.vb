@@ -100,6 +100,16 @@ Public Module Ui
     End Function
 
     ''' <summary>
+    ''' Answers a dialog by pressing its button with this text, as a file dialog needs.
+    ''' </summary>
+    Public Function Press(buttonText As String) As Func(Of Form, DialogResult)
+        Return Function(f)
+                   AllControls(f).OfType(Of Button)().First(Function(b) b.Text = buttonText).PerformClick()
+                   Return If(f.DialogResult = DialogResult.None, DialogResult.OK, f.DialogResult)
+               End Function
+    End Function
+
+    ''' <summary>
     ''' The text of a message box, or the caption and labels of another dialog.
     ''' </summary>
     Public Function DialogText(form As Form) As String
