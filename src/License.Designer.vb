@@ -28,7 +28,7 @@ Partial Class License
         Me.txtLicensee = New System.Windows.Forms.TextBox()
         Me.lblLicenseKey = New System.Windows.Forms.Label()
         Me.txtLicenseKey = New System.Windows.Forms.TextBox()
-        Me.lnkUrl = New System.Windows.Forms.LinkLabel()
+        Me.lblUrl = New System.Windows.Forms.Label()
         Me.btnOK = New System.Windows.Forms.Button()
         Me.btnCancel = New System.Windows.Forms.Button()
         Me.SuspendLayout()
@@ -93,11 +93,11 @@ Partial Class License
         Me.txtLicenseKey.Size = New System.Drawing.Size(380, 20)
         Me.txtLicenseKey.TabIndex = 1
         '
-        'lnkUrl
+        'lblUrl
         '
-        Me.lnkUrl.AutoSize = True
-        Me.lnkUrl.Location = New System.Drawing.Point(12, 156)
-        Me.lnkUrl.Name = "lnkUrl"
+        Me.lblUrl.AutoSize = True
+        Me.lblUrl.Location = New System.Drawing.Point(12, 156)
+        Me.lblUrl.Name = "lblUrl"
         '
         'btnOK
         '
@@ -125,7 +125,7 @@ Partial Class License
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.CancelButton = Me.btnCancel
         Me.ClientSize = New System.Drawing.Size(512, 219)
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblProduct, Me.lblClientIDCaption, Me.lblClientID, Me.lblClientNameCaption, Me.lblClientName, Me.lblLicensee, Me.txtLicensee, Me.lblLicenseKey, Me.txtLicenseKey, Me.lnkUrl, Me.btnOK, Me.btnCancel})
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.lblProduct, Me.lblClientIDCaption, Me.lblClientID, Me.lblClientNameCaption, Me.lblClientName, Me.lblLicensee, Me.txtLicensee, Me.lblLicenseKey, Me.txtLicenseKey, Me.lblUrl, Me.btnOK, Me.btnCancel})
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False
@@ -145,7 +145,7 @@ Partial Class License
     Private WithEvents txtLicensee As System.Windows.Forms.TextBox
     Private WithEvents lblLicenseKey As System.Windows.Forms.Label
     Private WithEvents txtLicenseKey As System.Windows.Forms.TextBox
-    Private WithEvents lnkUrl As System.Windows.Forms.LinkLabel
+    Private WithEvents lblUrl As System.Windows.Forms.Label
     Private WithEvents btnOK As System.Windows.Forms.Button
     Private WithEvents btnCancel As System.Windows.Forms.Button
 End Class

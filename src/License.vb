@@ -5,19 +5,17 @@
 ''' </summary>
 Public Class License
     Private ReadOnly _licenseInformation As LicenseInformation
-    Private ReadOnly _url As String
 
     Public Sub New(ByVal licenseInformation As LicenseInformation, ByVal productName As String, ByVal productTitle As String, ByVal url As String)
         InitializeComponent()
         _licenseInformation = licenseInformation
-        _url = url
         Text = String.Format(My.Resources.TITLE_LICENSE_FORM, productName)
         lblProduct.Text = productTitle
         lblClientID.Text = licenseInformation.SageClientID
         lblClientName.Text = licenseInformation.SageClientName
         txtLicensee.Text = licenseInformation.Licensee
         txtLicenseKey.Text = licenseInformation.FormattedLicenseKey
-        lnkUrl.Text = url
+        lblUrl.Text = url
     End Sub
 
     ''' <summary>
@@ -44,13 +42,5 @@ Public Class License
         _licenseInformation.LicenseKey = candidate.LicenseKey
         DialogResult = DialogResult.OK
         Close()
-    End Sub
-
-    Private Sub lnkUrl_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lnkUrl.LinkClicked
-        Try
-            Process.Start(_url)
-        Catch ex As Exception
-            MsgBox(String.Format(My.Resources.MSG_CANNOT_LAUNCH_WEB_PAGE, _url), MsgBoxStyle.Critical, Text)
-        End Try
     End Sub
 End Class

@@ -10,6 +10,19 @@ Imports Renci.SshNet.Common
 
 Namespace Chilkat
 
+    ''' <summary>
+    ''' The session log that DebugLogFilePath names, one timestamped line a message.
+    ''' </summary>
+    Friend Module SessionLog
+        Sub Append(logFile As String, message As String)
+            If String.IsNullOrEmpty(logFile) Then Return
+            Try
+                File.AppendAllText(logFile, String.Format("{0:yyyy-MM-dd HH:mm:ss} {1}{2}", Date.Now, message, Environment.NewLine))
+            Catch
+            End Try
+        End Sub
+    End Module
+
     Public Class PercentDoneEventArgs
         Inherits EventArgs
         Public Property PercentDone As Integer
@@ -36,11 +49,7 @@ Namespace Chilkat
         Private _lastPercent As Integer
 
         Protected Sub Log(message As String)
-            If String.IsNullOrEmpty(DebugLogFilePath) Then Return
-            Try
-                File.AppendAllText(DebugLogFilePath, String.Format("{0:yyyy-MM-dd HH:mm:ss} {1}{2}", Date.Now, message, Environment.NewLine))
-            Catch
-            End Try
+            SessionLog.Append(DebugLogFilePath, message)
         End Sub
 
         Protected Sub Progress(done As Long, total As Long)
@@ -499,11 +508,7 @@ Namespace Chilkat
         End Function
 
         Private Sub Log(message As String)
-            If String.IsNullOrEmpty(DebugLogFilePath) Then Return
-            Try
-                File.AppendAllText(DebugLogFilePath, String.Format("{0:yyyy-MM-dd HH:mm:ss} {1}{2}", Date.Now, message, Environment.NewLine))
-            Catch
-            End Try
+            SessionLog.Append(DebugLogFilePath, message)
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose

@@ -23,9 +23,6 @@ Public Class ArchiveTests
         Return Path.Combine(Environment.GetEnvironmentVariable("FTP_ROOT"), settings.FtpRemotePath.TrimStart("/"c))
     End Function
 
-    Private Shared Function Tools(form As frmSetup) As FastDatabaseManagement.Tools
-        Return GetPrivate(Of FastDatabaseManagement.Tools)(form, "_myTools")
-    End Function
 
     ''' <summary>
     ''' Backs SAMLTD up to a new FTP folder, then marks SAMLTD's data so that a restore shows.

@@ -180,8 +180,12 @@ Public Module Ui
         Return form.txtLog.Text
     End Function
 
+    Public Function ToolsOf(form As frmSetup) As FastDatabaseManagement.Tools
+        Return GetPrivate(Of FastDatabaseManagement.Tools)(form, "_myTools")
+    End Function
+
     Public Function ExitCode(form As frmSetup) As Integer
-        Return GetPrivate(Of FastDatabaseManagement.Tools)(form, "_myTools").ExitCode
+        Return ToolsOf(form).ExitCode
     End Function
 
     ''' <summary>

@@ -4,9 +4,6 @@
 ''' </summary>
 Public Class SageTests
 
-    Private Shared Function Tools(form As frmSetup) As FastDatabaseManagement.Tools
-        Return GetPrivate(Of FastDatabaseManagement.Tools)(form, "_myTools")
-    End Function
 
     <Fact>
     Public Sub TestAccpacSignOnSucceedsForAListedCompanyAndFailsForAnUnknownOne()

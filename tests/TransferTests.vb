@@ -41,9 +41,6 @@ Public Class TransferTests
         Return settings
     End Function
 
-    Private Shared Function Tools(form As frmSetup) As FastDatabaseManagement.Tools
-        Return GetPrivate(Of FastDatabaseManagement.Tools)(form, "_myTools")
-    End Function
 
     <Theory>
     <InlineData(0)>
@@ -91,9 +88,9 @@ Public Class TransferTests
         Dim folder As String = NewFolder("Attach")
         File.WriteAllText(Path.Combine(folder, "one.log"), "first")
         File.WriteAllText(Path.Combine(folder, "two.log"), "second")
-        Tools(form).LogIt("A line of the run.", EventLogEntryType.Warning)
+        ToolsOf(form).LogIt("A line of the run.", EventLogEntryType.Warning)
 
-        Assert.True(Tools(form).SendMailLog(Nothing, New List(Of String) From {Path.Combine(folder, "one.log"), Path.Combine(folder, "two.log")}))
+        Assert.True(ToolsOf(form).SendMailLog(Nothing, New List(Of String) From {Path.Combine(folder, "one.log"), Path.Combine(folder, "two.log")}))
 
         Dim message As String = Assert.Single(Received(settings.MailTo))
         Assert.Contains("Subject: Nightly: Notes", message)
@@ -116,14 +113,14 @@ Public Class TransferTests
         File.WriteAllBytes(local, Enumerable.Range(0, 100000).Select(Function(i) CByte(i Mod 251)).ToArray())
         Dim down As String = NewFolder("Down")
 
-        Assert.True(Tools(form).Upload(local, name, False))
-        Assert.True(Tools(form).DownloadWithRetry(down, name))
+        Assert.True(ToolsOf(form).Upload(local, name, False))
+        Assert.True(ToolsOf(form).DownloadWithRetry(down, name))
         Assert.Equal(File.ReadAllBytes(local), File.ReadAllBytes(Path.Combine(down, name)))
-        Assert.True(Tools(form).DeleteFile(name, EventLogEntryType.Error))
-        Assert.True(Tools(form).DeleteFile(name, EventLogEntryType.Error))
+        Assert.True(ToolsOf(form).DeleteFile(name, EventLogEntryType.Error))
+        Assert.True(ToolsOf(form).DeleteFile(name, EventLogEntryType.Error))
         If protocol = 0 Then Assert.Contains(name & " was not deleted: it is not on the FTP server.", Log(form))
 
-        Assert.False(Tools(form).DownloadWithRetry(down, name))
+        Assert.False(ToolsOf(form).DownloadWithRetry(down, name))
         Assert.Contains("The maximum wait of 0 minutes was reached.", Log(form))
         AssertSucceeded(form)
     End Sub
@@ -152,7 +149,7 @@ Public Class TransferTests
         Dim nextId As Integer = CInt(File.ReadAllText(counter).Split(vbTab)(2))
 
         Dim signon As SignOn53 = CType(CallPrivate(form, "SignOnToAccpac", "ADMIN", "ADMIN", "SAMINC", "74A", True), SignOn53)
-        Assert.True(Tools(form).SendMailLog(signon, New List(Of String)))
+        Assert.True(ToolsOf(form).SendMailLog(signon, New List(Of String)))
         signon.SignMeOff()
 
         Dim row As String() = File.ReadAllLines(audit).Last().Split(vbTab)
@@ -166,7 +163,7 @@ Public Class TransferTests
         File.WriteAllText(apps, appsBefore.Replace("74A", "73A"))
         Dim rowsBefore As Integer = File.ReadAllLines(Path.Combine(DataFolder("SAMLTD"), "CS0025.txt")).Length
         signon = CType(CallPrivate(form, "SignOnToAccpac", "ADMIN", "ADMIN", "SAMLTD", "74A", True), SignOn53)
-        Assert.True(Tools(form).SendMailLog(signon, New List(Of String)))
+        Assert.True(ToolsOf(form).SendMailLog(signon, New List(Of String)))
         signon.SignMeOff()
         File.WriteAllText(apps, appsBefore)
         Assert.Equal(rowsBefore, File.ReadAllLines(Path.Combine(DataFolder("SAMLTD"), "CS0025.txt")).Length)
