@@ -107,4 +107,13 @@ Public Class LicenseTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub HelpUserGuideAndHomePageSayWhyTheyCannotOpen()
+        Dim form As frmSetup = OpenForm(NewSettings("Backup"))
+        Dim guide As String = Assert.Single(Answering(Sub() CallPrivate(form, "UserGuideToolStripMenuItem_Click", form, EventArgs.Empty), Reply(DialogResult.OK)))
+        Assert.NotEmpty(guide)
+        Dim home As String = Assert.Single(Answering(Sub() CallPrivate(form, "LansaTraSoftwareIncHomePageToolStripMenuItem_Click", form, EventArgs.Empty), Reply(DialogResult.OK)))
+        Assert.Equal("Cannot open " & form.LansaTraSoftwareIncHomePageToolStripMenuItem.Text & ".", home)
+    End Sub
+
 End Class
