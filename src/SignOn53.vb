@@ -68,7 +68,8 @@ Public Class SignOn53
         Get
             Dim companies As New Dictionary(Of String, String)
             For Each org As AccpacOrg In AccpacOrgs.ReadAll()
-                If Not org.IsSystem AndAlso Not companies.ContainsKey(org.OrgID) Then companies.Add(org.OrgID, org.Description)
+                Dim info As New OrgInfo With {.Id = org.OrgID, .SystemId = org.SystemOrgID}
+                If Not info.IsSystem AndAlso Not companies.ContainsKey(org.OrgID) Then companies.Add(org.OrgID, org.Description)
             Next
             Return companies
         End Get

@@ -76,12 +76,6 @@ Namespace LansaTra.AccpacAPI
         Public Property ServerName As String
         Public Property DatabaseName As String
         Public Property SignonID As String
-
-        Public ReadOnly Property IsSystem As Boolean
-            Get
-                Return String.IsNullOrWhiteSpace(SystemOrgID) OrElse SystemOrgID = OrgID
-            End Get
-        End Property
     End Class
 
     ''' <summary>
