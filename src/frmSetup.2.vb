@@ -574,8 +574,8 @@ Partial Public Class frmSetup
             Exit Sub
         End If
 
-        ' --- Verify the credentials for the FastDBTools connection
-        If chkUseFastDbTools.Checked AndAlso Not FastDbToolsCredentialsValid() Then
+        ' --- Verify the credentials for the FastDB check connection
+        If chkUseFastDbCheck.Checked AndAlso Not FastDbCheckCredentialsValid() Then
             Exit Sub
         End If
 

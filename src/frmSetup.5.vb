@@ -216,7 +216,7 @@ Partial Public Class frmSetup
 					End While
 
 					If oSignon53 Is Nothing Then
-						_myTools.LogIt(String.Format(My.Resources.ERROR_ACCPAC_SIGNON_FAILED, sOrgs(i)), EventLogEntryType.Error)
+						_myTools.LogIt(String.Format(My.Resources.ERROR_ACCPAC_SIGNON_FAILED, _mySettings.AccpacLoginDB), EventLogEntryType.Error)
 						Exit Sub
 					End If
 

@@ -91,18 +91,18 @@ Partial Public Class frmSetup
             _bDisplayed = True
             _licenseInformation = ReadLicense()
 
-            ' Unattended runs require a license that is both active and not expired. End stops
-            ' the process at once, and ExitCode 2 is what the scheduler sees.
+            ' Unattended runs require a license that is both active and not expired. Environment.Exit
+            ' stops the process at once with ExitCode 2, which is what the scheduler sees.
             If Not _licenseInformation.Active() Then
                 _myTools.WriteToEventLog(String.Format(My.Resources.ERROR_INVALID_LICENSE_KEY, Application.ProductName), Application.ProductName, EventLogEntryType.Error, "Application")
                 Environment.ExitCode = 2
-                End
+                Environment.Exit(Environment.ExitCode)
             End If
 
             If _licenseInformation.Expired(0) Then
                 _myTools.WriteToEventLog(String.Format(My.Resources.ERROR_LICENSE_EXPIRED, _mySettings.ProductName), Application.ProductName, EventLogEntryType.Error, "Application")
                 Environment.ExitCode = 2
-                End
+                Environment.Exit(Environment.ExitCode)
             End If
 
             'Process data synchronously and exit
@@ -116,7 +116,7 @@ Partial Public Class frmSetup
             ' The exit code left by the tools object is passed on to the scheduler as the
             ' process result.
             Environment.ExitCode = _myTools.ExitCode
-            End
+            Environment.Exit(Environment.ExitCode)
 
         End If
 

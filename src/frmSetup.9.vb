@@ -58,7 +58,7 @@ Partial Public Class frmSetup
         ' http://stackoverflow.com/questions/3862676/windows-task-scheduler-with-xml-source
 
         If Not IsAdministrator Then
-            MessageBox.Show(String.Format("You must have Administrative privileges in order to create Scheduled Task '{0}'", lblSettingsFile.Text), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(String.Format("You must have Administrative privileges in order to create Scheduled Task '{0}'", txtTaskName.Text), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
             Exit Sub
         End If

@@ -84,6 +84,12 @@ Public Class SageTests
         form = OpenForm(settings)
         CallPrivate(form, "Restore")
         Assert.Equal(orgsBefore, File.ReadAllText(orgsTable))
+
+        ' A sign-on company that does not exist stops the load, and the log names it.
+        settings.AccpacLoginDB = "ZETA"
+        form = OpenForm(settings)
+        CallPrivate(form, "Restore")
+        Assert.Contains("Sage 300 sign-on to ZETA failed.", Log(form))
         File.WriteAllText(scratch, systemData)
     End Sub
 

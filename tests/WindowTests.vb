@@ -121,10 +121,16 @@ Public Class WindowTests
         form.cboIntegrityCompany_Add.Text = "SAMLTD"
         form.chkUseFastDbCheck.Checked = True
         GetPrivate(Of TextBox)(form, "txtIntegrityServerPassword").Text = "pw"
+        ' Fast check with a blank server is refused by this tab's own check.
+        Assert.Equal("Server [\Instance] cannot be blank.", Assert.Single(Answering(Sub() Handle(form, "btnIntegrityCompany_Add_Click"), Reply(DialogResult.OK))))
+        Assert.Empty(Items(form.lstIntegrityCompany))
         GetPrivate(Of ComboBox)(form, "cboIntegrityServerName").Text = "sqlhost"
         Handle(form, "btnIntegrityCompany_Add_Click")
+        ' The Backup/Restore tab's Fast DB Tools fields play no part in this list.
+        form.chkUseFastDbTools.Checked = True
+        GetPrivate(Of ComboBox)(form, "cboServerName").Text = String.Empty
         form.cboIntegrityCompany_Add.Text = "SAMINC"
-        Handle(form, "btnIntegrityCompany_Add_Click")
+        Assert.Empty(Answering(Sub() Handle(form, "btnIntegrityCompany_Add_Click")))
         Assert.Equal({"SAMLTD", "SAMINC"}, Items(form.lstIntegrityCompany))
 
         form.lstIntegrityCompany.SelectedIndex = 0
