@@ -10,7 +10,7 @@ if [ ! -f "$exe" ] || [ -n "$(find "$here/src" "$here/stubs" -newer "$exe" \( -n
   dotnet build "$here/src/FastDatabaseManagement.vbproj" -nologo -v q >&2
 fi
 
-key="/etc/mono/registry/LocalMachine/software/accpac international, inc./accpac/configuration"
+key="${MONO_REGISTRY_PATH:-/etc/mono/registry}/LocalMachine/software/accpac international, inc./accpac/configuration"
 if [ ! -f "$key/values.xml" ]; then
   shared="${SAGE_SHARED_DATA:-$HOME/.local/share/Sage300/SharedData}"
   mkdir -p "$shared/SITE" "$key"
@@ -35,7 +35,8 @@ if [ ! -f "$key/values.xml" ]; then
 XML
 fi
 
-export PATH="$here/stubs:$PATH" MONO_IOMAP=all
+# Mono's event log keeps nothing unless MONO_EVENTLOG_TYPE is set: keep the entries as files.
+export PATH="$here/stubs:$PATH" MONO_IOMAP=all MONO_EVENTLOG_TYPE="${MONO_EVENTLOG_TYPE:-local:$HOME/.local/share/FastDatabaseManagement/EventLog}"
 if [ -z "${DISPLAY:-}" ]; then
   exec xvfb-run -a mono "$exe" "$@"
 fi

@@ -97,6 +97,7 @@ Namespace LansaTra.AccpacAPI
 
         Public Shared Function ReadAll() As List(Of AccpacOrg)
             Dim orgs As New List(Of AccpacOrg)
+            If Not AccpacConfig.GetInstance().IsInstalled Then Return orgs
             Dim file As String = AccpacConfig.GetInstance().OrgsTablePath
             If Not IO.File.Exists(file) Then Return orgs
             For Each line As String In IO.File.ReadAllLines(file)
