@@ -4,7 +4,10 @@
 set -eu
 here=$(cd "$(dirname "$0")" && pwd)
 dotnet build "$here/tests/Tests.vbproj" -nologo -v q -clp:"NoSummary;ErrorsOnly"
-runner=$(ls "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
+# The runner goes beside the program, so that the program's own folder (Application.StartupPath)
+# is the build output, as it is for the program itself.
+cp "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net472/* "$here/tests/bin/Debug/net48/"
+runner="$here/tests/bin/Debug/net48/xunit.console.exe"
 scratch=$(mktemp -d)
 trap 'rm -rf "$scratch"' EXIT
 export MONO_REGISTRY_PATH="$scratch/registry" TASK_SCHEDULER_STORE="$scratch/tasks" PATH="$here/stubs:$PATH" MONO_IOMAP=all

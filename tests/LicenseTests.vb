@@ -111,7 +111,8 @@ Public Class LicenseTests
     Public Sub HelpUserGuideAndHomePageSayWhyTheyCannotOpen()
         Dim form As frmSetup = OpenForm(NewSettings("Backup"))
         Dim guide As String = Assert.Single(Answering(Sub() CallPrivate(form, "UserGuideToolStripMenuItem_Click", form, EventArgs.Empty), Reply(DialogResult.OK)))
-        Assert.NotEmpty(guide)
+        ' The shipped guide reaches the document opener; with none on this machine Mono refuses it.
+        Assert.Equal("Access denied", guide)
         Dim home As String = Assert.Single(Answering(Sub() CallPrivate(form, "LansaTraSoftwareIncHomePageToolStripMenuItem_Click", form, EventArgs.Empty), Reply(DialogResult.OK)))
         Assert.Equal("Cannot open " & form.LansaTraSoftwareIncHomePageToolStripMenuItem.Text & ".", home)
     End Sub
