@@ -38,10 +38,6 @@ Namespace AccpacCOMAPI
             message = _messages(index) : priority = tagErrorPriority.ERRORPRIORITY_ERROR
             param1 = String.Empty : param2 = String.Empty : source = "AccpacSession" : messageNumber = index
         End Sub
-
-        Public Sub Clear()
-            _messages.Clear()
-        End Sub
     End Class
 
     ''' <summary>
@@ -51,14 +47,12 @@ Namespace AccpacCOMAPI
     Public Class AccpacSession
         Public ReadOnly Property Errors As New AccpacErrors
         Public Property AppID As String
-        Public Property AppVersion As String
         Public Property UserID As String
         Public Property CompanyID As String
         Public Property IsOpened As Boolean
 
         Public Sub Init(objectHandle As String, appId As String, programName As String, appVersion As String)
             Me.AppID = appId
-            Me.AppVersion = appVersion
         End Sub
 
         Public Sub Open(user As String, password As String, companyId As String, sessionDate As Date, flags As Integer, reserved As String)
@@ -306,7 +300,6 @@ Namespace AccpacCOMAPI
     ''' </summary>
     Public Class AccpacDataIntegrity
 
-        Public Property TablesChecked As Integer
         Public Property Errors As Integer
         Public Property Warnings As Integer
 
@@ -324,7 +317,6 @@ Namespace AccpacCOMAPI
                     Dim table As String = Path.GetFileNameWithoutExtension(file)
                     If Not active.Any(Function(a) table.StartsWith(a, StringComparison.OrdinalIgnoreCase)) Then Continue For
                     If progress IsNot Nothing AndAlso Not progress(table) Then Exit For
-                    TablesChecked += 1
                     Dim rows As List(Of String()) = ViewFile.ReadRows(file)
                     If rows.Count = 0 Then
                         log.WriteLine("W: {0} has no records.", table) : Warnings += 1

@@ -75,7 +75,6 @@ Namespace Microsoft.SqlServer.Management.Smo
     Public Class PercentCompleteEventArgs
         Inherits EventArgs
         Public Property Percent As Integer
-        Public Property Message As String
     End Class
 
     Public Delegate Sub PercentCompleteEventHandler(sender As Object, e As PercentCompleteEventArgs)
@@ -98,7 +97,7 @@ Namespace Microsoft.SqlServer.Management.Smo
             Using cn As New SqlConnection(server.ConnectionContext.ConnectionString)
                 AddHandler cn.InfoMessage, Sub(sender, e)
                                                Dim m As Match = Regex.Match(e.Message, "^(\d+) percent processed")
-                                               If m.Success Then RaiseEvent PercentComplete(Me, New PercentCompleteEventArgs With {.Percent = CInt(m.Groups(1).Value), .Message = e.Message})
+                                               If m.Success Then RaiseEvent PercentComplete(Me, New PercentCompleteEventArgs With {.Percent = CInt(m.Groups(1).Value)})
                                            End Sub
                 cn.Open()
                 Using cmd As SqlCommand = cn.CreateCommand()
@@ -124,13 +123,11 @@ Namespace Microsoft.SqlServer.Management.Smo
         Public Property LogTruncation As BackupTruncateLogType
 
         Public Sub SqlBackup(server As Server)
-            Execute(server, If(Action = BackupActionType.Log, "BACKUP LOG @database TO {0}", "BACKUP DATABASE @database TO {0}"))
+            Execute(server, "BACKUP DATABASE @database TO {0}")
         End Sub
 
         Protected Overrides Function Options() As IEnumerable(Of String)
-            Dim list As New List(Of String) From {If(Initialize, "INIT", "NOINIT")}
-            If Incremental AndAlso Action = BackupActionType.Database Then list.Add("DIFFERENTIAL")
-            Return list
+            Return {If(Initialize, "INIT", "NOINIT")}
         End Function
     End Class
 
@@ -140,7 +137,7 @@ Namespace Microsoft.SqlServer.Management.Smo
         Public Property ReplaceDatabase As Boolean
 
         Public Sub SqlRestore(server As Server)
-            Execute(server, If(Action = RestoreActionType.Log, "RESTORE LOG @database FROM {0}", "RESTORE DATABASE @database FROM {0}"))
+            Execute(server, "RESTORE DATABASE @database FROM {0}")
         End Sub
 
         Protected Overrides Function Options() As IEnumerable(Of String)
