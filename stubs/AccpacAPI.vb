@@ -97,8 +97,9 @@ Namespace LansaTra.AccpacAPI
 
         Public Shared Function ReadAll() As List(Of AccpacOrg)
             Dim orgs As New List(Of AccpacOrg)
-            If Not AccpacConfig.GetInstance().IsInstalled Then Return orgs
-            Dim file As String = AccpacConfig.GetInstance().OrgsTablePath
+            Dim config As AccpacConfig = AccpacConfig.GetInstance()
+            If Not config.IsInstalled Then Return orgs
+            Dim file As String = config.OrgsTablePath
             If Not IO.File.Exists(file) Then Return orgs
             For Each line As String In IO.File.ReadAllLines(file)
                 If String.IsNullOrWhiteSpace(line) Then Continue For
