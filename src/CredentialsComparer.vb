@@ -12,11 +12,11 @@ Public Class CredentialsComparer : Implements IEqualityComparer(Of Credentials)
     ''' </summary>
     Public Overloads Function GetHashCode(credential As Credentials) As Integer Implements IEqualityComparer(Of Credentials).GetHashCode
         If credential Is Nothing Then Return 0
-        Dim hOrgID = If(credential.OrgID Is Nothing, 0, credential.OrgID.GetHashCode())
-        Dim hServerName = If(credential.ServerName Is Nothing, 0, credential.ServerName.GetHashCode())
-        Dim hUserID = If(credential.UserID Is Nothing, 0, credential.UserID.GetHashCode())
-        Dim hPassword = If(credential.ClearPassword Is Nothing, 0, credential.ClearPassword.GetHashCode())
-        Dim hDatabase = If(credential.Database Is Nothing, 0, credential.Database.GetHashCode())
+        Dim hOrgID = If(credential.OrgID, String.Empty).GetHashCode()
+        Dim hServerName = If(credential.ServerName, String.Empty).GetHashCode()
+        Dim hUserID = If(credential.UserID, String.Empty).GetHashCode()
+        Dim hPassword = If(credential.ClearPassword, String.Empty).GetHashCode()
+        Dim hDatabase = If(credential.Database, String.Empty).GetHashCode()
         Return hOrgID Xor hServerName Xor hUserID Xor hPassword Xor hDatabase
     End Function
 End Class

@@ -12,13 +12,13 @@ Public Class MSSQLDatabaseComparer : Implements IEqualityComparer(Of MSSQLDataba
     End Function
     Public Overloads Function GetHashCode(database As MSSQLDatabase) As Integer Implements IEqualityComparer(Of MSSQLDatabase).GetHashCode
         If database Is Nothing Then Return 0
-        Dim hName = If(database.Name Is Nothing, 0, database.Name.GetHashCode())
-        Dim hServerName = If(database.ServerName Is Nothing, 0, database.ServerName.GetHashCode())
-        Dim hUserID = If(database.UserID Is Nothing, 0, database.UserID.GetHashCode())
-        Dim hPassword = If(database.ClearPassword Is Nothing, 0, database.ClearPassword.GetHashCode())
-        Dim hDatabase = If(database.Database Is Nothing, 0, database.Database.GetHashCode())
-        Dim hDisk = If(database.FileDevice Is Nothing, 0, database.FileDevice.GetHashCode())
-        Dim hPath = If(database.FilePath Is Nothing, 0, database.FilePath.GetHashCode())
+        Dim hName = If(database.Name, String.Empty).GetHashCode()
+        Dim hServerName = If(database.ServerName, String.Empty).GetHashCode()
+        Dim hUserID = If(database.UserID, String.Empty).GetHashCode()
+        Dim hPassword = If(database.ClearPassword, String.Empty).GetHashCode()
+        Dim hDatabase = If(database.Database, String.Empty).GetHashCode()
+        Dim hDisk = If(database.FileDevice, String.Empty).GetHashCode()
+        Dim hPath = If(database.FilePath, String.Empty).GetHashCode()
         Return hName Xor hServerName Xor hUserID Xor hPassword Xor hDatabase Xor hDisk Xor hPath
     End Function
 End Class

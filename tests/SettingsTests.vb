@@ -65,6 +65,11 @@ Public Class SettingsTests
         settings.ClearChanged()
         settings.FastDBLoadSettings = New List(Of Credentials)
         Assert.True(settings.Changed)
+
+        settings.ClearChanged()
+        settings.FastDBCheckSettings = New List(Of Credentials) From {New Credentials With {.OrgID = "SAMINC"}}
+        settings.FastDBCheckSettings = New List(Of Credentials) From {New Credentials With {.OrgID = "SAMINC", .Database = Nothing}}
+        Assert.False(settings.Changed)
     End Sub
 
 End Class
