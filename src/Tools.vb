@@ -481,7 +481,7 @@ Public Class Tools
         If myFiles.Length > 0 Then
             For Each myCopiedFile In myFiles
                 If Not LanpakLicenseFile(myCopiedFile.Name) Then
-                    CopyFile(myCopiedFile.FullName, myDestDir, myCopiedFile.Name, myLogIt)
+                    CopyFile(myCopiedFile.FullName, myDestDir, myCopiedFile.Name)
                 Else
                     If myLogIt Then LogIt(LogIndent & String.Format(My.Resources.MSG_COPY_FILE_EXCLUDED, myCopiedFile.Name))
                 End If
@@ -492,9 +492,9 @@ Public Class Tools
     End Sub
 
     ''' <summary>
-    ''' A test send has no audit entry and no attachments, writes a verbose log and tries a plain
-    ''' connection after a TLS failure. bSucceededInsecure reports whether only that plain
-    ''' connection worked.
+    ''' A test send has no audit entry and no attachments, writes a verbose log and checks a plain
+    ''' connection, sending no login and no mail, when the server refuses STARTTLS.
+    ''' bSucceededInsecure reports whether only that plain connection worked.
     ''' </summary>
     Public Function SendTestMail(ByVal myTo As String, ByVal myFrom As String, ByVal myServer As String, ByVal myPort As String, ByVal mySubject As String, ByVal myEmailBody As String, ByVal myEnableSsl As Boolean, ByVal myAccountName As String, ByVal myPassword As String, ByRef bSucceededInsecure As Boolean) As Boolean
         Return SendEmail(Nothing, myTo, myFrom, myServer, myPort, mySubject, myEmailBody, myEnableSsl, myAccountName, myPassword, Nothing, True, bSucceededInsecure)
@@ -554,9 +554,9 @@ Public Class Tools
         If _mySettings.MailSendLog Then
             myZipAttachmentsName = AppendPath(_mySettings.WorkingFolder, My.Settings.ATTACHMENT_ZIP_FILE)
             myAttachments = attachments
-            ' If zipping throws, the original files are attached instead. The zip in WorkingFolder
-            ' is deleted after sending, whether or not the send worked, and delete errors are
-            ' ignored.
+            ' If zipping throws or the zip is not written, the original files are attached
+            ' instead. The zip in WorkingFolder is deleted after sending, whether or not the send
+            ' worked, and delete errors are ignored.
             If _mySettings.MailZipAttachments Then
                 If attachments IsNot Nothing Then
                     Try
@@ -569,10 +569,11 @@ Public Class Tools
                                 zipArchive.AppendOneFileOrDir(myCurrentAttachment, False)
                             Next
                         End If
-                        zipArchive.WriteZipAndClose()
-                        myAttachments = New List(Of String)
-                        myAttachments.Add(zipArchive.FileName)
-                        LogIt(String.Format("Zipping attachments into file {0} completed.", My.Settings.ATTACHMENT_ZIP_FILE), EventLogEntryType.Information)
+                        If zipArchive.WriteZipAndClose() Then
+                            myAttachments = New List(Of String)
+                            myAttachments.Add(zipArchive.FileName)
+                            LogIt(String.Format("Zipping attachments into file {0} completed.", My.Settings.ATTACHMENT_ZIP_FILE), EventLogEntryType.Information)
+                        End If
 
                     Catch ev As Exception
                         LogIt(ev.Message, EventLogEntryType.Error)
@@ -674,14 +675,15 @@ Public Class Tools
                     If myAccpac IsNot Nothing Then CSEMLAUD.Log(myAccpac, mailman, email)
                     Return success
                 End If
-                ' Only test sends fall back, and only when TLS or SSL was in use. AutoFix is
-                ' turned off so the port number does not switch the cleared TLS settings back on
-                ' for the retry.
-                If bTestEmail And (mailman.StartTLS Or mailman.SmtpSsl) Then
+                ' Only test sends fall back, and only when TLS or SSL was in use and the server
+                ' refused STARTTLS. The plain connection is only checked: no login and no mail go
+                ' out unencrypted. AutoFix is turned off so the port number does not switch the
+                ' cleared TLS settings back on for the check.
+                If bTestEmail And (mailman.StartTLS Or mailman.SmtpSsl) And mailman.SmtpFailReason = "StartTlsFailed" Then
                     mailman.AutoFix = False
                     mailman.StartTLS = False
                     mailman.SmtpSsl = False
-                    success = mailman.SendEmail(email) ' Try an insecure connection..
+                    success = mailman.VerifySmtpConnection() ' Try an insecure connection, sending nothing..
                     If success Then
                         bSucceededInsecure = True
                         If myAccpac IsNot Nothing Then CSEMLAUD.Log(myAccpac, mailman, email)
@@ -699,7 +701,7 @@ Public Class Tools
                     errorMessage &= String.Format(" Error={0}.", mailman.SmtpFailReason)
                 End If
                 If Not FastDatabaseManagementSettings.Interactive Then
-                    WriteToEventLog(errorMessage, ExitCodeFail, EventLogEntryType.Information)
+                    WriteToEventLog(errorMessage, _mySettings.ProductName, EventLogEntryType.Information)
                 End If
                 LogIt(errorMessage, EventLogEntryType.Warning)
                 Return False
@@ -1311,7 +1313,11 @@ Public Class Tools
                     Return bFileDeleted
                 Case 1
                     SFtpConnect(False, False)
-                    sftp.RemoveFile(sRemoteFile)
+                    ' A file that is no longer on the server counts as deleted, as for FTP.
+                    If Not sftp.RemoveFile(sRemoteFile) AndAlso sftp.GetFileSize32(sRemoteFile, False, False) >= 0 Then
+                        LogIt(String.Format(My.Resources.ERROR_FTP_DELETE_FAILED, ftpFile, sftp.LastErrorText), severity)
+                        Return False
+                    End If
                     SFtpDisconnect()
             End Select
             LogIt(String.Format(My.Resources.MSG_FTP_FILE_DELETED, ftpFile))
@@ -1557,7 +1563,7 @@ Public Class Tools
             Dim myDatabaseRestore As Restore = New Restore()
             Dim bkDevice = New BackupDeviceItem(db.FileDevice, DeviceType.File)
             LogIt(String.Format(My.Resources.MSG_SQL_RESTORE_STARTED, db.Name))
-            myDatabaseRestore.Database = db.Name
+            myDatabaseRestore.Database = db.Database
             myDatabaseRestore.Action = RestoreActionType.Database
             myDatabaseRestore.Devices.Add(bkDevice)
             ' An existing database with this name is overwritten.

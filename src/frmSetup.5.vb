@@ -258,14 +258,14 @@ Partial Public Class frmSetup
 									For Each file As FileInfo In di.GetFiles("*.*")
 										If file.Name.ToUpper() = My.Settings.ORGS_TABLE_NAME Then
 											If _mySettings.RestoreOrgsTable Then
-												_myTools.CopyFile(file.FullName, sDestinationPath, file.Name, CType(-1, EventLogEntryType))
+												_myTools.CopyFile(file.FullName, sDestinationPath, file.Name)
 											Else
 												_myTools.LogIt("        " & String.Format(My.Resources.MSG_COPY_FILE_EXCLUDED, file.Name), EventLogEntryType.Information)
 											End If
 										ElseIf file.Extension.ToUpper() = ".BIN" Then
 											_myTools.LogIt("        " & String.Format(My.Resources.MSG_COPY_FILE_EXCLUDED, file.Name), EventLogEntryType.Information)
 										Else
-											_myTools.CopyFile(file.FullName, sDestinationPath, file.Name, CType(-1, EventLogEntryType))
+											_myTools.CopyFile(file.FullName, sDestinationPath, file.Name)
 										End If
 
 										If _myTools.CancelButtonPressed() Then Exit Sub

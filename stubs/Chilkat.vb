@@ -235,6 +235,7 @@ Namespace Chilkat
         Public Property AuthFailReason As Integer
         Public Property InitializeFailCode As Integer
         Public Property InitializeFailReason As String = String.Empty
+        Public Property LastErrorText As String = String.Empty
         Private _host As String
         Private _port As Integer
         Private _client As SftpClient
@@ -328,6 +329,7 @@ Namespace Chilkat
                 _client.DeleteFile(remotePath)
                 Return True
             Catch ex As Exception
+                LastErrorText = ex.Message
                 Log(ex.Message)
                 Return False
             End Try
@@ -481,6 +483,24 @@ Namespace Chilkat
             End If
             Log(String.Format("SendEmail to {0}:{1}: {2} ({3})", SmtpHost, SmtpPort, SmtpFailReason, LastSmtpStatus))
             Return SmtpFailReason = "Success"
+        End Function
+
+        ''' <summary>
+        ''' Connects without TLS and reads the server's greeting; no login and no mail are sent.
+        ''' </summary>
+        Public Function VerifySmtpConnection() As Boolean
+            Try
+                Using client As New TcpClient(SmtpHost, SmtpPort), reader As New StreamReader(client.GetStream())
+                    client.ReceiveTimeout = 30000
+                    Dim greeting As String = reader.ReadLine()
+                    Log("VerifySmtpConnection to " & SmtpHost & ":" & SmtpPort & ": " & greeting)
+                    client.GetStream().Write(Text.Encoding.ASCII.GetBytes("QUIT" & vbCrLf), 0, 6)
+                    Return greeting IsNot Nothing AndAlso greeting.StartsWith("220")
+                End Using
+            Catch ex As Exception
+                Log(ex.Message)
+                Return False
+            End Try
         End Function
 
         Private Shared Function Check(email As Email) As String

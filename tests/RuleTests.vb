@@ -36,6 +36,10 @@ Public Class RuleTests
         File.WriteAllText(Path.Combine(source, "SETTINGS.ISM"), "settings")
         ToolsOf(form).CopySharedFolderRoot(source, Path.Combine(target, "root"), True)
         Assert.Equal({"SETTINGS.ISM"}, Directory.GetFiles(Path.Combine(target, "root")).Select(Function(f) Path.GetFileName(f)).ToArray())
+        ToolsOf(form).LogClear()
+        ' No file can be created in /proc, even by root: the copy fails.
+        ToolsOf(form).CopySharedFolderRoot(source, "/proc/self", True)
+        Assert.Equal(2, ExitCode(form))
 
         Dim company As String = Path.Combine(SharedData, "company")
         Directory.CreateDirectory(Path.Combine(company, "AdvisorLogs"))

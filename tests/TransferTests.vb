@@ -70,7 +70,7 @@ Public Class TransferTests
 
         form.chkSmtpEnableSSL.Checked = True
         Assert.StartsWith("Send Test Email failed with 'Enable SSL' checked. However,", Assert.Single(Answering(click, Reply(DialogResult.OK))))
-        Assert.Equal(2, Received(settings.MailTo).Count)
+        Assert.Single(Received(settings.MailTo))
 
         form.chkSmtpEnableSSL.Checked = False
         form.txtSmtpPort.Text = "1"
