@@ -55,8 +55,8 @@ Partial Public Class frmSetup
         cboMyMode.Items.Add(My.Settings.MODE_RESTORE)
 
         ' --- Hide buttons if the OS is Windows XP/2003 which cannot run task scheduler
-        btnCreateScheduledTask.Visible = String.Compare(Environment.OSVersion.Version.Major.ToString(CultureInfo.InvariantCulture), "6", StringComparison.InvariantCultureIgnoreCase) >= 0
-        btnStartTaskScheduler.Visible = String.Compare(Environment.OSVersion.Version.Major.ToString(CultureInfo.InvariantCulture), "6", StringComparison.InvariantCultureIgnoreCase) >= 0
+        btnCreateScheduledTask.Visible = Environment.OSVersion.Version.Major >= 6
+        btnStartTaskScheduler.Visible = Environment.OSVersion.Version.Major >= 6
 
         ' --- The form appearance and action depends on how it has been called --------------------------------------------------------
 

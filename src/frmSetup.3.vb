@@ -269,7 +269,7 @@ Partial Public Class frmSetup
     End Sub
 
     Private Function AddListItem(ByRef list As ListBox, sText As String) As Boolean
-        If sText <> "" Then
+        If Trim(sText) <> "" Then
             Dim sAdd As String = Trim(sText)
             For Each sTest As String In list.Items
                 ' Duplicates are rejected by an exact, case-sensitive match against the trimmed

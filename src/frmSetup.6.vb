@@ -185,10 +185,10 @@ Partial Public Class frmSetup
                         If (res = DialogResult.Yes) Then
                             'Save file location
                             Try
-                                Dim writer As New StreamWriter(txtSettingsFile.Text)
-                                Dim serializer As XmlSerializer = New XmlSerializer(_mySettings.GetType)
-                                serializer.Serialize(writer, _mySettings)
-                                writer.Close()
+                                Using writer As New StreamWriter(txtSettingsFile.Text)
+                                    Dim serializer As XmlSerializer = New XmlSerializer(_mySettings.GetType)
+                                    serializer.Serialize(writer, _mySettings)
+                                End Using
                                 _mySettings.ClearChanged()
                                 My.Settings.LAST_XML_FILE = txtSettingsFile.Text
                                 My.Settings.Save()

@@ -506,8 +506,9 @@ Partial Public Class frmSetup
             _myTools.LogIt(ex.Message, EventLogEntryType.Information)
             MsgBox(String.Format(My.Resources.MSG_FAILED, btnServerSignonTest.Text), MsgBoxStyle.Information, _mySettings.ProductName)
         Finally
-            ' Clearing this connection string's pool in Finally means the tested sign-on is
-            ' not kept open, whether the test passed or failed.
+            ' Closing the connection and clearing this connection string's pool in Finally
+            ' means the tested sign-on is not kept open, whether the test passed or failed.
+            cn.Close()
             SqlConnection.ClearPool(cn)
             Cursor = Cursors.Default
             Enabled = True

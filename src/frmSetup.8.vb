@@ -117,8 +117,10 @@ Partial Public Class frmSetup
             MsgBox(String.Format(My.Resources.MSG_FAILED, btnSQLServerSignonTest.Text) & " " & My.Resources.MSG_SEE_LOG_TAB,
                 MsgBoxStyle.Critical, _mySettings.ProductName)
         Finally
-            ' Clearing the pool for this connection string makes the next test with the same
-            ' settings open a new connection instead of reusing one from this test.
+            ' Closing the connection and clearing the pool for this connection string makes the
+            ' next test with the same settings open a new connection instead of reusing one from
+            ' this test.
+            sqlConn.Close()
             SqlClient.SqlConnection.ClearPool(sqlConn)
             Cursor = Cursors.Default
             Enabled = True
@@ -347,6 +349,7 @@ Partial Public Class frmSetup
                 MsgBox(String.Format(My.Resources.MSG_FAILED, btnIntegrityServerSignonTest.Text) & " " & My.Resources.MSG_SEE_LOG_TAB,
                     MsgBoxStyle.Critical, _mySettings.ProductName)
             Finally
+                sqlConn.Close()
                 SqlClient.SqlConnection.ClearPool(sqlConn)
                 Cursor = Cursors.Default
                 Enabled = True
@@ -521,17 +524,18 @@ Partial Public Class frmSetup
 
         Try
             If _myTools.SevenZipExists Then
-                Dim myProcess As New Process
-                myProcess.StartInfo.FileName = Path.Combine(_myTools.SevenZipPath, "7z.exe")
-                ' x extracts with folder paths, -y answers yes to every prompt, so existing files
-                ' are overwritten, and -o sends the output to the dated archive folder. Paths are
-                ' quoted so spaces survive. Naming the .001 volume lets 7-Zip read the following
-                ' volumes in order.
-                myProcess.StartInfo.Arguments = "x -y -o""" & archiveDir & """ """ & sArchivePath & """"
-                If Debugger.IsAttached Then _myTools.LogAppend(myProcess.StartInfo.FileName & " " & myProcess.StartInfo.Arguments)
-                myProcess.Start()
-                ' The UI thread waits here until 7-Zip exits.
-                myProcess.WaitForExit()
+                Using myProcess As New Process
+                    myProcess.StartInfo.FileName = Path.Combine(_myTools.SevenZipPath, "7z.exe")
+                    ' x extracts with folder paths, -y answers yes to every prompt, so existing files
+                    ' are overwritten, and -o sends the output to the dated archive folder. Paths are
+                    ' quoted so spaces survive. Naming the .001 volume lets 7-Zip read the following
+                    ' volumes in order.
+                    myProcess.StartInfo.Arguments = "x -y -o""" & archiveDir & """ """ & sArchivePath & """"
+                    If Debugger.IsAttached Then _myTools.LogAppend(myProcess.StartInfo.FileName & " " & myProcess.StartInfo.Arguments)
+                    myProcess.Start()
+                    ' The UI thread waits here until 7-Zip exits.
+                    myProcess.WaitForExit()
+                End Using
             Else
                 Throw New Exception("System error. Missing files required to decompress archive.")
             End If

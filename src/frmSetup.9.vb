@@ -330,9 +330,10 @@ Partial Public Class frmSetup
 
     Private Sub CheckForProductUpdatesToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CheckForProductUpdatesToolStripMenuItem.Click
 
-        Dim updateCheck As New CheckForUpdates(Tools.BuildDate)
+        Using updateCheck As New CheckForUpdates(Tools.BuildDate)
 
-        updateCheck.ShowDialog()
+            updateCheck.ShowDialog()
+        End Using
     End Sub
 
 #Region "Ssl class"
