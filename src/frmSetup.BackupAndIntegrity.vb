@@ -342,7 +342,6 @@ Partial Public Class frmSetup
     ''' unless IntegrityCheck is set.
     ''' </summary>
     Private Sub CheckDataIntegrity(ByRef dbLoaded As Dictionary(Of String, Boolean))
-        Dim destination As String
         Dim bLoaded As Boolean
         Dim j As Integer
         Dim orgIDs() As String

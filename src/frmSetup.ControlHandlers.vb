@@ -1,7 +1,6 @@
 Imports System.IO
 Imports LansaTra.AccpacAPI
 Imports LansaTra.DBTestLib
-Imports FastDBCheck
 
 Partial Public Class frmSetup
     Inherits System.Windows.Forms.Form

@@ -1,12 +1,9 @@
-Imports Accpac.Advantage
-Imports ChilkatTest
 Imports System.Collections.Generic
 Imports System.IO
 Imports System.Net.Mail
 Imports System.Security
 Imports System.Windows.Forms
 Imports System.Xml.Serialization
-Imports LansaTra.SQL
 
 Partial Public Class frmSetup
 	Inherits System.Windows.Forms.Form

@@ -12,8 +12,6 @@ Imports System.Windows.Forms
 Imports System.Threading
 Imports System.Diagnostics
 Imports Microsoft.Win32.TaskScheduler
-Imports LansaTra.AccpacAPI.ValidationRoutines
-Imports LansaTra.DBTestLib.DBUtility
 Imports System.Data.SqlClient
 Imports System.Xml
 Imports Chilkat
@@ -24,8 +22,6 @@ Imports System.Collections.Generic
 Imports LansaTra.AccpacAPI
 Imports System.Security.Cryptography.X509Certificates
 Imports System.Net.Security
-Imports FastDatabaseManagement.DBUtility.DBConnectionInfo
-Imports FastDatabaseManagement.DBUtility
 Imports FastDatabaseManagement.Tools
 
 #End Region
