@@ -185,9 +185,7 @@ Public Class FastDatabaseManagementSettings
             Mode = Me._mstrMode
         End Get
         Set(value As String)
-            ' VB names are case-insensitive, so the lowercase changed here assigns the Changed
-            ' property and follows its sticky rule.
-            changed = (Not (value = Me._mstrMode))
+            Changed = (Not (value = Me._mstrMode))
             Me._mstrMode = value
         End Set
     End Property
@@ -207,7 +205,7 @@ Public Class FastDatabaseManagementSettings
             JobName = Me._mstrJobName
         End Get
         Set(value As String)
-            changed = (Not (value = Me._mstrJobName))
+            Changed = (Not (value = Me._mstrJobName))
             Me._mstrJobName = value
         End Set
     End Property
@@ -274,7 +272,7 @@ Public Class FastDatabaseManagementSettings
             WorkingFolder = Me._mstrWorkingFolder
         End Get
         Set(value As String)
-            changed = Not (value = Me._mstrWorkingFolder)
+            Changed = Not (value = Me._mstrWorkingFolder)
             Me._mstrWorkingFolder = value
         End Set
     End Property
@@ -336,7 +334,7 @@ Public Class FastDatabaseManagementSettings
             BackupSharedFolder = Me._mbBackupSharedFolder
         End Get
         Set(value As Boolean)
-            changed = (Not (value = Me._mbBackupSharedFolder))
+            Changed = (Not (value = Me._mbBackupSharedFolder))
             Me._mbBackupSharedFolder = value
         End Set
     End Property
@@ -346,7 +344,7 @@ Public Class FastDatabaseManagementSettings
             SharedFolderSelect = Me._mstrSharedFolderSelect
         End Get
         Set(value As String)
-            changed = Not (value = Me._mstrSharedFolderSelect)
+            Changed = Not (value = Me._mstrSharedFolderSelect)
             Me._mstrSharedFolderSelect = value
         End Set
     End Property
@@ -356,7 +354,7 @@ Public Class FastDatabaseManagementSettings
             TargetFolder = Me._mstrTargetFolder
         End Get
         Set(value As String)
-            changed = Not (value = Me._mstrTargetFolder)
+            Changed = Not (value = Me._mstrTargetFolder)
             Me._mstrTargetFolder = value
         End Set
     End Property
@@ -366,7 +364,7 @@ Public Class FastDatabaseManagementSettings
             NumberOfArchives = Me._miArchives
         End Get
         Set(value As Integer)
-            changed = (Not (value = Me._miArchives))
+            Changed = (Not (value = Me._miArchives))
             Me._miArchives = value
         End Set
     End Property
@@ -389,7 +387,7 @@ Public Class FastDatabaseManagementSettings
             IntegrityCheck = Me._mbIntegrityCheck
         End Get
         Set(value As Boolean)
-            changed = (Not (value = Me._mbIntegrityCheck))
+            Changed = (Not (value = Me._mbIntegrityCheck))
             Me._mbIntegrityCheck = value
         End Set
     End Property
@@ -399,7 +397,7 @@ Public Class FastDatabaseManagementSettings
             IntegrityCompany = Me._mstrIntegrityCompany
         End Get
         Set(value As String)
-            changed = Not (value = Me._mstrIntegrityCompany)
+            Changed = Not (value = Me._mstrIntegrityCompany)
             Me._mstrIntegrityCompany = value
         End Set
     End Property
@@ -409,7 +407,7 @@ Public Class FastDatabaseManagementSettings
             IntegrityLogPath = Me._mstrIntegrityLogPath
         End Get
         Set(value As String)
-            changed = Not (value = Me._mstrIntegrityLogPath)
+            Changed = Not (value = Me._mstrIntegrityLogPath)
             Me._mstrIntegrityLogPath = value
         End Set
     End Property
@@ -419,7 +417,7 @@ Public Class FastDatabaseManagementSettings
             NumberOfDaysToKeepIntegrityCheckLogs = Me._miIntegrityDaysToKeepLogs
         End Get
         Set(value As Integer)
-            changed = value <> Me._miIntegrityDaysToKeepLogs
+            Changed = value <> Me._miIntegrityDaysToKeepLogs
             Me._miIntegrityDaysToKeepLogs = value
         End Set
     End Property
@@ -429,7 +427,7 @@ Public Class FastDatabaseManagementSettings
             FtpFiles = Me._mbFtpFiles
         End Get
         Set(value As Boolean)
-            changed = (Not (value = Me._mbFtpFiles))
+            Changed = (Not (value = Me._mbFtpFiles))
             Me._mbFtpFiles = value
         End Set
     End Property
@@ -439,7 +437,7 @@ Public Class FastDatabaseManagementSettings
             FtpServer = Me._mstrFtpServer
         End Get
         Set(value As String)
-            changed = Not (value = Me._mstrFtpServer)
+            Changed = Not (value = Me._mstrFtpServer)
             Me._mstrFtpServer = value
         End Set
     End Property
@@ -449,7 +447,7 @@ Public Class FastDatabaseManagementSettings
             FtpUser = Me._mstrFtpUser
         End Get
         Set(value As String)
-            changed = Not (value = Me._mstrFtpUser)
+            Changed = Not (value = Me._mstrFtpUser)
             Me._mstrFtpUser = value
         End Set
     End Property
@@ -468,7 +466,7 @@ Public Class FastDatabaseManagementSettings
             FtpClearPassword = If(Me._mbFtpPassword Is Nothing, String.Empty, Me._myTripleDES.Decrypt(Me._mbFtpPassword))
         End Get
         Set(value As String)
-            changed = Not (value = FtpClearPassword)
+            Changed = Not (value = FtpClearPassword)
             Me._mbFtpPassword = Me._myTripleDES.Encrypt(value)
         End Set
     End Property
@@ -491,7 +489,7 @@ Public Class FastDatabaseManagementSettings
             FtpRemotePath = Me._mstrFtpRemotePath
         End Get
         Set(value As String)
-            changed = Not (value = Me._mstrFtpRemotePath)
+            Changed = Not (value = Me._mstrFtpRemotePath)
             Me._mstrFtpRemotePath = value
         End Set
     End Property
@@ -501,7 +499,7 @@ Public Class FastDatabaseManagementSettings
             FtpMaxDelay = Me._miFtpMaxDelay
         End Get
         Set(value As Integer)
-            changed = (Not (value = Me._miFtpMaxDelay))
+            Changed = (Not (value = Me._miFtpMaxDelay))
             Me._miFtpMaxDelay = value
         End Set
     End Property
@@ -511,7 +509,7 @@ Public Class FastDatabaseManagementSettings
             FtpDelay = Me._miFtpDelay
         End Get
         Set(value As Integer)
-            changed = (Not (value = Me._miFtpDelay))
+            Changed = (Not (value = Me._miFtpDelay))
             Me._miFtpDelay = value
         End Set
     End Property
@@ -521,7 +519,7 @@ Public Class FastDatabaseManagementSettings
             FtpFileSize = Me._miFtpFileSize
         End Get
         Set(value As Integer)
-            changed = (Not (value = Me._miFtpFileSize))
+            Changed = (Not (value = Me._miFtpFileSize))
             Me._miFtpFileSize = value
         End Set
     End Property
@@ -531,7 +529,7 @@ Public Class FastDatabaseManagementSettings
             FtpFileSizeUnit = Me._mstrFtpFileSizeUnit
         End Get
         Set(value As String)
-            changed = Not (value = Me._mstrFtpFileSizeUnit)
+            Changed = Not (value = Me._mstrFtpFileSizeUnit)
             Me._mstrFtpFileSizeUnit = value
         End Set
     End Property
@@ -541,7 +539,7 @@ Public Class FastDatabaseManagementSettings
             FtpPort = Me._miFtpPort
         End Get
         Set(value As Integer)
-            changed = (Not (value = Me._miFtpPort))
+            Changed = (Not (value = Me._miFtpPort))
             Me._miFtpPort = value
         End Set
     End Property
@@ -551,17 +549,17 @@ Public Class FastDatabaseManagementSettings
             FtpLeaveFiles = Me._mbFtpLeaveFiles
         End Get
         Set(value As Boolean)
-            changed = (Not (value = Me._mbFtpLeaveFiles))
+            Changed = (Not (value = Me._mbFtpLeaveFiles))
             Me._mbFtpLeaveFiles = value
         End Set
     End Property
 
     Public Property FtpEnableSSL As Boolean
         Get
-            FtpEnableSSL = Me._mbFtpEnableSSL
+            FtpEnableSSL = Me._mbFtpEnableSsl
         End Get
         Set(value As Boolean)
-            changed = (Not (value = Me._mbFtpEnableSsl))
+            Changed = (Not (value = Me._mbFtpEnableSsl))
             Me._mbFtpEnableSsl = value
         End Set
     End Property
@@ -571,7 +569,7 @@ Public Class FastDatabaseManagementSettings
             FtpProtocol = Me._miFtpProtocol
         End Get
         Set(value As Integer)
-            changed = (Not (value = Me._miFtpProtocol))
+            Changed = (Not (value = Me._miFtpProtocol))
             Me._miFtpProtocol = value
         End Set
     End Property
@@ -581,7 +579,7 @@ Public Class FastDatabaseManagementSettings
             KeepDownloadFiles = Me._mbKeepDownloadFiles
         End Get
         Set(value As Boolean)
-            changed = (Not (value = Me._mbKeepDownloadFiles))
+            Changed = (Not (value = Me._mbKeepDownloadFiles))
             Me._mbKeepDownloadFiles = value
         End Set
     End Property
@@ -591,7 +589,7 @@ Public Class FastDatabaseManagementSettings
             MailSendLog = Me._mbMailSendLog
         End Get
         Set(value As Boolean)
-            changed = (Not (value = Me._mbMailSendLog))
+            Changed = (Not (value = Me._mbMailSendLog))
             Me._mbMailSendLog = value
         End Set
     End Property
@@ -601,7 +599,7 @@ Public Class FastDatabaseManagementSettings
             MailFrom = Me._mstrMailFrom
         End Get
         Set(value As String)
-            changed = Not (value = Me._mstrMailFrom)
+            Changed = Not (value = Me._mstrMailFrom)
             Me._mstrMailFrom = value
         End Set
     End Property
@@ -611,7 +609,7 @@ Public Class FastDatabaseManagementSettings
             MailTo = Me._mstrMailTo
         End Get
         Set(value As String)
-            changed = Not (value = Me._mstrMailTo)
+            Changed = Not (value = Me._mstrMailTo)
             Me._mstrMailTo = value
         End Set
     End Property
@@ -621,7 +619,7 @@ Public Class FastDatabaseManagementSettings
             MailServer = Me._mstrMailServer
         End Get
         Set(value As String)
-            changed = Not (value = Me._mstrMailServer)
+            Changed = Not (value = Me._mstrMailServer)
             Me._mstrMailServer = value
         End Set
     End Property
@@ -631,7 +629,7 @@ Public Class FastDatabaseManagementSettings
             MailPort = Me._miMailPort
         End Get
         Set(value As Integer)
-            changed = (Not (value = Me._miMailPort))
+            Changed = (Not (value = Me._miMailPort))
             Me._miMailPort = value
         End Set
     End Property
@@ -641,7 +639,7 @@ Public Class FastDatabaseManagementSettings
             SMTPEnableSSL = Me._mbSmtpEnableSsl
         End Get
         Set(value As Boolean)
-            changed = (Not (value = Me._mbSmtpEnableSsl))
+            Changed = (Not (value = Me._mbSmtpEnableSsl))
             Me._mbSmtpEnableSsl = value
         End Set
     End Property
@@ -651,7 +649,7 @@ Public Class FastDatabaseManagementSettings
             MailZipAttachments = Me._mbMailZipAttachments
         End Get
         Set(value As Boolean)
-            changed = (Not (value = Me._mbMailZipAttachments))
+            Changed = (Not (value = Me._mbMailZipAttachments))
             Me._mbMailZipAttachments = value
         End Set
     End Property
@@ -661,7 +659,7 @@ Public Class FastDatabaseManagementSettings
             SMTPAccountName = Me._mstrSmtpAccountName
         End Get
         Set(value As String)
-            changed = Not (value = Me._mstrSmtpAccountName)
+            Changed = Not (value = Me._mstrSmtpAccountName)
             Me._mstrSmtpAccountName = value
         End Set
     End Property
@@ -695,7 +693,7 @@ Public Class FastDatabaseManagementSettings
             MailSubject = Me._mstrMailSubject
         End Get
         Set(value As String)
-            changed = (Not (value = Me._mstrMailSubject))
+            Changed = (Not (value = Me._mstrMailSubject))
             Me._mstrMailSubject = value
         End Set
     End Property
@@ -773,7 +771,7 @@ Public Class FastDatabaseManagementSettings
             Dim myDiff As IEnumerable(Of Credentials) = _mFastDBLoadSettings.Except(value,
                                                                                     New CredentialsComparer)
 
-            changed = (myDiff.Count > 0)
+            Changed = (myDiff.Count > 0)
             _mFastDBLoadSettings = value
         End Set
     End Property
@@ -788,7 +786,7 @@ Public Class FastDatabaseManagementSettings
             Dim myDiff As IEnumerable(Of Credentials) = _mFastDBCheckSettings.Except(value,
                                                                                                 New CredentialsComparer)
 
-            changed = (myDiff.Count > 0)
+            Changed = (myDiff.Count > 0)
             _mFastDBCheckSettings = value
         End Set
     End Property
@@ -798,7 +796,7 @@ Public Class FastDatabaseManagementSettings
     Public ReadOnly Property OrgIDs As String()
         Get
             ' Splits on commas, trims each entry and drops blanks. " A, ,B ," gives {"A", "B"}.
-            Dim myData As String() = AccpacDatabases.Split(CChar(","))
+            Dim myData As String() = AccpacDatabases.Split(","c)
             Dim mIDs As New List(Of String)
             For i As Integer = 0 To myData.Length - 1
                 If (myData(i).Trim <> vbNullString) Then
@@ -813,7 +811,7 @@ Public Class FastDatabaseManagementSettings
     Public ReadOnly Property SharedFolders As String()
         Get
             ' Same parsing as OrgIDs: comma-separated, trimmed, blanks dropped.
-            Dim myData As String() = Me._mstrSharedFolderSelect.Split(CChar(","))
+            Dim myData As String() = Me._mstrSharedFolderSelect.Split(","c)
             Dim mIDs As New List(Of String)
             For i As Integer = 0 To myData.Length - 1
                 If (myData(i).Trim <> vbNullString) Then
@@ -828,7 +826,7 @@ Public Class FastDatabaseManagementSettings
     Public ReadOnly Property CheckOrgIDs As String()
         Get
             ' Same parsing as OrgIDs, applied to the integrity check list.
-            Dim myData As String() = IntegrityCompany.Split(CChar(","))
+            Dim myData As String() = IntegrityCompany.Split(","c)
             Dim mIDs As New List(Of String)
             For i As Integer = 0 To myData.Length - 1
                 If (myData(i).Trim <> vbNullString) Then
@@ -849,7 +847,7 @@ Public Class FastDatabaseManagementSettings
             Dim myDiff As IEnumerable(Of MSSQLDatabase) = _mMssqlDatabaseSettings.Except(value,
                                                                                     New MSSQLDatabaseComparer)
 
-            changed = (myDiff.Count > 0)
+            Changed = (myDiff.Count > 0)
             _mMssqlDatabaseSettings = value
         End Set
     End Property
