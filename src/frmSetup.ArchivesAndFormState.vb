@@ -236,13 +236,13 @@ Partial Public Class frmSetup
             ' The thresholds are powers of 1024. Example: 1536 gives "1.50 Kb" and 1073741824
             ' gives "1.00 Gb".
             If bytes >= GB Then
-                Return Format(bytes / 1024 / 1024 / 1024, "#0.00") & " Gb"
+                Return Format(bytes / GB, "#0.00") & " Gb"
             ElseIf bytes >= MB Then
-                Return Format(bytes / 1024 / 1024, "#0.00") & " Mb"
+                Return Format(bytes / MB, "#0.00") & " Mb"
             ElseIf bytes >= KB Then
-                Return Format(bytes / 1024, "#0.00") & " Kb"
+                Return Format(bytes / KB, "#0.00") & " Kb"
             ElseIf bytes < KB Then
-                Return Fix(bytes) & " Bytes"
+                Return bytes & " Bytes"
             End If
         Catch
             'Do nothing
@@ -251,25 +251,25 @@ Partial Public Class frmSetup
     End Function
 
     Private Function AnythingDownloaded(sArchiveFolder As String) As Boolean
-        Dim _Path As String
+        Dim sPath As String
 
         If Not Directory.Exists(sArchiveFolder) Then
             Return False
         End If
 
-        _Path = _myTools.AppendPath({sArchiveFolder, "Download"})
-        If Directory.Exists(_Path) Then
-            If File.Exists(_myTools.AppendPath({_Path, "FastDatabaseManagement.log"})) Then
+        sPath = _myTools.AppendPath({sArchiveFolder, "Download"})
+        If Directory.Exists(sPath) Then
+            If File.Exists(_myTools.AppendPath({sPath, "FastDatabaseManagement.log"})) Then
                 Return True
             Else
                 ' A Download folder counts only if it holds either log file. When it exists
                 ' without them, the Dump folder is not checked.
-                Return File.Exists(_myTools.AppendPath({_Path, "SOXBackup.log"}))
+                Return File.Exists(_myTools.AppendPath({sPath, "SOXBackup.log"}))
             End If
         Else
             ' Without a Download folder, the presence of a Dump folder counts as downloaded.
-            _Path = _myTools.AppendPath({sArchiveFolder, "Dump"})
-            Return Directory.Exists(_Path)
+            sPath = _myTools.AppendPath({sArchiveFolder, "Dump"})
+            Return Directory.Exists(sPath)
         End If
     End Function
 
@@ -280,8 +280,8 @@ Partial Public Class frmSetup
         If Not (_myTools.CancelButtonPressed) Then
             If _mySettings.TargetFolder <> vbNullString Then
                 Try
-                    Dim OldestDir As DirectoryInfo = New DirectoryInfo(_mySettings.TargetFolder)
-                    dirs = OldestDir.GetDirectories()
+                    Dim TargetDir As DirectoryInfo = New DirectoryInfo(_mySettings.TargetFolder)
+                    dirs = TargetDir.GetDirectories()
                     ' Only folders named as four, two and two digits joined by underscores are
                     ' treated as archives. Anything else in the target folder is never counted or
                     ' removed.
@@ -303,8 +303,8 @@ Partial Public Class frmSetup
                             ' and the walk starts with the oldest archive.
                             ArchiveList.Sort(StringComparer.InvariantCultureIgnoreCase)
                             VldArchives = New List(Of String)
-                            For Each FileName In ArchiveList
-                                If AnythingDownloaded(FileName) Then VldArchives.Add(FileName)
+                            For Each ArchivePath In ArchiveList
+                                If AnythingDownloaded(ArchivePath) Then VldArchives.Add(ArchivePath)
                             Next
 
                             If (VldArchives.Count > _mySettings.NumberOfArchives) Then
@@ -313,15 +313,15 @@ Partial Public Class frmSetup
                                 ' along the way. Example: keeping 3 of 5 downloaded folders gives
                                 ' Count 2, so the walk stops after the second downloaded folder.
                                 Count = VldArchives.Count - _mySettings.NumberOfArchives
-                                For Each FileName In ArchiveList
-                                    _myTools.LogIt(String.Format(My.Resources.MSG_REMOVING_ARCHIVE, FileName), EventLogEntryType.Information)
+                                For Each ArchivePath In ArchiveList
+                                    _myTools.LogIt(String.Format(My.Resources.MSG_REMOVING_ARCHIVE, ArchivePath), EventLogEntryType.Information)
                                     ' Test for downloads before RemoveFolder: once the folder is
                                     ' gone AnythingDownloaded returns False, and Count would never
                                     ' fall.
-                                    If AnythingDownloaded(FileName) Then
+                                    If AnythingDownloaded(ArchivePath) Then
                                         Count -= 1
                                     End If
-                                    _myTools.RemoveFolder(FileName, True)
+                                    _myTools.RemoveFolder(ArchivePath, True)
                                     If Count < 1 Then Exit For
                                 Next
                             End If
@@ -332,9 +332,9 @@ Partial Public Class frmSetup
                             ' oldest are removed.
                             Dim Count = ArchiveList.Count - _mySettings.NumberOfArchives
                             ArchiveList.Sort(StringComparer.InvariantCultureIgnoreCase)
-                            For Each FileName In ArchiveList
-                                _myTools.LogIt(String.Format(My.Resources.MSG_REMOVING_ARCHIVE, FileName), EventLogEntryType.Information)
-                                _myTools.RemoveFolder(FileName, True)
+                            For Each ArchivePath In ArchiveList
+                                _myTools.LogIt(String.Format(My.Resources.MSG_REMOVING_ARCHIVE, ArchivePath), EventLogEntryType.Information)
+                                _myTools.RemoveFolder(ArchivePath, True)
                                 Count -= 1
                                 If (Count < 1) Then Exit For
                             Next
@@ -355,10 +355,10 @@ Partial Public Class frmSetup
             If _mySettings.TargetFolder <> vbNullString Then
                 Try
                     _myTools.LogIt(String.Format(My.Resources.MSG_SCANNING_ARCHIVE, _mySettings.TargetFolder), EventLogEntryType.Information)
-                    Dim OldestDir As DirectoryInfo = New DirectoryInfo(_mySettings.TargetFolder)
-                    dirs = OldestDir.GetDirectories()
+                    Dim TargetDir As DirectoryInfo = New DirectoryInfo(_mySettings.TargetFolder)
+                    dirs = TargetDir.GetDirectories()
                     Dim Exp As Regex = New Regex("^\d{4}_\d{2}_\d{2}$")
-                    Dim FileCount As Integer = 0
+                    Dim ArchiveCount As Integer = 0
                     Dim TotalSize As Long = 0
 
                     For Each singleDir In dirs
@@ -367,15 +367,15 @@ Partial Public Class frmSetup
                                 If AnythingDownloaded(singleDir.FullName) Then
                                     ' In restore mode only archives with downloads are counted,
                                     ' but TotalSize still includes every dated folder.
-                                    FileCount += 1
+                                    ArchiveCount += 1
                                 End If
                             Else
-                                FileCount += 1
+                                ArchiveCount += 1
                             End If
                             TotalSize += FolderSize(New DirectoryInfo(singleDir.FullName))
                         End If
                     Next
-                    _myTools.LogIt("    " & String.Format(My.Resources.MSG_ARCHIVE_SIZE, FileCount, GetBytes(TotalSize)), EventLogEntryType.Information)
+                    _myTools.LogIt("    " & String.Format(My.Resources.MSG_ARCHIVE_SIZE, ArchiveCount, GetBytes(TotalSize)), EventLogEntryType.Information)
                 Catch ex As Exception
                     _myTools.LogIt("    " & String.Format(My.Resources.MSG_SCANNING_ARCHIVE_FAILED, ex.Message), EventLogEntryType.Error)
                 Finally

@@ -5,7 +5,7 @@ Imports LansaTra.DBTestLib
 Partial Public Class frmSetup
     Inherits System.Windows.Forms.Form
 
-    Private Sub Button1_Click_1(sender As Object, e As EventArgs) Handles btnSharedFolder.Click
+    Private Sub btnSharedFolder_Click(sender As Object, e As EventArgs) Handles btnSharedFolder.Click
         Dim sFolder As String
         Dim d As System.IO.DirectoryInfo
         sFolder = BrowseDirectorysOnly.BrowseForFolder(Me, lblSharedFolderSelect.Text, txtSharedFolderSelect_Add.Text)
@@ -147,7 +147,7 @@ Partial Public Class frmSetup
         Enabled = False
         Cursor = System.Windows.Forms.Cursors.WaitCursor
         Dim sMsg, sBody As String
-        Dim bHtml As Boolean
+        Dim bSucceededInsecure As Boolean
         Try
             _myTools.LogClear()
             _myTools.LogIt(String.Format(My.Resources.MSG_STARTED, btnMailTest.Text), EventLogEntryType.Information)
@@ -164,10 +164,10 @@ Partial Public Class frmSetup
               _licenseInformation.Licensee & Environment.NewLine & _
               _licenseInformation.FormattedLicenseKey & Environment.NewLine
 
-            ' bHtml is read after the call. When it comes back True, the send only succeeded with
-            ' SSL unchecked, and the message says so instead of plain success.
-            If _myTools.SendTestMail(txtMailTo.Text, txtMailFrom.Text, txtSmtpServer.Text, txtSmtpPort.Text, _mySettings.ProductName, sBody, chkSmtpEnableSSL.Checked, txtSMTPAccountName.Text, txtSMTPPassword.Text, bHtml) Then
-                If bHtml = False Then
+            ' bSucceededInsecure is read after the call. When it comes back True, the send only
+            ' succeeded with SSL unchecked, and the message says so instead of plain success.
+            If _myTools.SendTestMail(txtMailTo.Text, txtMailFrom.Text, txtSmtpServer.Text, txtSmtpPort.Text, _mySettings.ProductName, sBody, chkSmtpEnableSSL.Checked, txtSMTPAccountName.Text, txtSMTPPassword.Text, bSucceededInsecure) Then
+                If bSucceededInsecure = False Then
                     sMsg = String.Format(My.Resources.MSG_SUCCEEDED, btnMailTest.Text)
                 Else
                     sMsg = String.Format("{0} failed with '{1}' checked. However, {0} succeeded with '{1}' unchecked. {2} {3} does not support '{1}' so it should be unchecked.", btnMailTest.Text, chkSmtpEnableSSL.Text, lblSmtpServer.Text, txtSmtpServer.Text)

@@ -19,7 +19,7 @@ Imports Microsoft.Win32
 Partial Public Class frmSetup
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
+#Region " Load and field handlers "
 
     ' ReSharper disable FunctionNeverReturns
     ' ReSharper disable AssignNullToNotNullAttribute
@@ -164,8 +164,6 @@ Partial Public Class frmSetup
 
 #Region " Properties "
 
-    Private Delegate Function D(Of T)() As T
-
     Private Property AccpacIsLoaded As Boolean
         Get
             Return _bAccpacApiLoaded
@@ -263,7 +261,7 @@ Partial Public Class frmSetup
             cboDatabaseName.IntegralHeight = Not cboDatabaseName.IntegralHeight
             ' The error box is queued with BeginInvoke so it appears after the DropDown event
             ' has returned, not while the list is opening.
-            BeginInvoke(New D(Of DialogResult)(Function() MessageBox.Show(ex.Message, _mySettings.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)))
+            BeginInvoke(New Func(Of DialogResult)(Function() MessageBox.Show(ex.Message, _mySettings.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)))
 
         End Try
 
@@ -547,7 +545,7 @@ Partial Public Class frmSetup
 
     Private Sub btnSqlDB_Add_Click(sender As Object, e As EventArgs) Handles btnSqlDB_Add.Click
 
-        Dim sqlServerDatabases As New MSSQLDatabase
+        Dim sqlServerDatabase As New MSSQLDatabase
 
         If lblSQLDatabase.Text = String.Empty Then
             MsgBox(String.Format(My.Resources.ERROR_BLANK, lblSQLDatabase.Text), MsgBoxStyle.Exclamation, Text)
@@ -555,18 +553,18 @@ Partial Public Class frmSetup
         End If
         If Not SqlDbCredentialsValid(False) Then Return
 
-        sqlServerDatabases.Name = cboSQLDatabaseName.Text
-        sqlServerDatabases.ServerName = cboSQLServerName.Text
-        sqlServerDatabases.UserID = txtSQLServerLoginID.Text
-        sqlServerDatabases.ClearPassword = txtSQLServerPassword.Text
-        sqlServerDatabases.Database = cboSQLDatabaseName.Text
-        sqlServerDatabases.FileDevice = txtSQLDevice.Text
-        sqlServerDatabases.FilePath = txtSQLFile.Text
+        sqlServerDatabase.Name = cboSQLDatabaseName.Text
+        sqlServerDatabase.ServerName = cboSQLServerName.Text
+        sqlServerDatabase.UserID = txtSQLServerLoginID.Text
+        sqlServerDatabase.ClearPassword = txtSQLServerPassword.Text
+        sqlServerDatabase.Database = cboSQLDatabaseName.Text
+        sqlServerDatabase.FileDevice = txtSQLDevice.Text
+        sqlServerDatabase.FilePath = txtSQLFile.Text
 
         ' The stored entry is written before the list is updated, so re-adding an existing key
         ' replaces its settings. The fields are cleared only when AddListItem reports True.
-        SetMssqlServerDatabase(sqlServerDatabases)
-        If AddListItem(LstSqlDB, sqlServerDatabases.Key) Then
+        SetMssqlServerDatabase(sqlServerDatabase)
+        If AddListItem(LstSqlDB, sqlServerDatabase.Key) Then
             ClearSqldbSettings()
         End If
     End Sub
@@ -604,12 +602,12 @@ Partial Public Class frmSetup
             ' the emptied drop-down is redrawn.
             cboSQLDatabaseName.IntegralHeight = Not cboSQLDatabaseName.IntegralHeight
             cboSQLDatabaseName.IntegralHeight = Not cboSQLDatabaseName.IntegralHeight
-            BeginInvoke(New D(Of DialogResult)(Function() MessageBox.Show(ex.Message, _mySettings.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)))
+            BeginInvoke(New Func(Of DialogResult)(Function() MessageBox.Show(ex.Message, _mySettings.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)))
         End Try
     End Sub
 
     Private Sub LstSqlDB_SelectedIndexChanged(sender As Object, e As EventArgs) Handles LstSqlDB.SelectedIndexChanged
-        Dim sqlServerDatabases As MSSQLDatabase
+        Dim sqlServerDatabase As MSSQLDatabase
         Dim sDescription As String
         If LstSqlDB.Text <> String.Empty Then
             sDescription = LstSqlDB.Items(LstSqlDB.SelectedIndex).ToString()
@@ -619,23 +617,23 @@ Partial Public Class frmSetup
         ' The description shows first but is then overwritten by the stored Database value. An
         ' unknown description loads the fields of a new, empty MSSQLDatabase.
         cboSQLDatabaseName.Text = sDescription
-        sqlServerDatabases = GetMssqlServerDatabase(sDescription)
-        cboSQLServerName.Text = sqlServerDatabases.ServerName
-        txtSQLServerLoginID.Text = sqlServerDatabases.UserID
-        txtSQLServerPassword.Text = sqlServerDatabases.ClearPassword
-        cboSQLDatabaseName.Text = sqlServerDatabases.Database
-        txtSQLDevice.Text = sqlServerDatabases.FileDevice
-        txtSQLFile.Text = sqlServerDatabases.FilePath
+        sqlServerDatabase = GetMssqlServerDatabase(sDescription)
+        cboSQLServerName.Text = sqlServerDatabase.ServerName
+        txtSQLServerLoginID.Text = sqlServerDatabase.UserID
+        txtSQLServerPassword.Text = sqlServerDatabase.ClearPassword
+        cboSQLDatabaseName.Text = sqlServerDatabase.Database
+        txtSQLDevice.Text = sqlServerDatabase.FileDevice
+        txtSQLFile.Text = sqlServerDatabase.FilePath
     End Sub
 
     Private Sub btnBrowseSQLDevice_Click(sender As Object, e As EventArgs) Handles btnBrowseSQLDevice.Click
         ' The file dialog browses through a connection to master on the chosen server,
         ' starting from the current device path. Any error it raises is shown rather than
         ' propagated.
-        Dim additionalFilter = New SQLServerFileDialog(_myTools.BuildConnectionString(cboSQLServerName.Text, txtSQLServerLoginID.Text, txtSQLServerPassword.Text, "master"), txtSQLDevice.Text)
+        Dim fileDialog = New SQLServerFileDialog(_myTools.BuildConnectionString(cboSQLServerName.Text, txtSQLServerLoginID.Text, txtSQLServerPassword.Text, "master"), txtSQLDevice.Text)
         Try
-            If additionalFilter.ShowDialog = DialogResult.OK Then
-                txtSQLDevice.Text = additionalFilter.FileName
+            If fileDialog.ShowDialog = DialogResult.OK Then
+                txtSQLDevice.Text = fileDialog.FileName
             End If
         Catch ex As Exception
             MsgBox(ex.Message)
