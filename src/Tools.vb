@@ -1117,11 +1117,11 @@ Public Class Tools
         Try
             Dim sRemotePath As String = UnixPathCombine(sRemoteDir, sFile)
             Select Case _mySettings.FtpProtocol
-                Case 0
+                Case FastDatabaseManagementSettings.PROTOCOL_FTP
                     FtpConnect(False, False)
                     iFileSize = ftp.GetSizeByName(sRemotePath)
                     FtpDisconnect()
-                Case 1
+                Case FastDatabaseManagementSettings.PROTOCOL_SFTP
                     SFtpConnect(False, False)
                     iFileSize = sftp.GetFileSize32(sRemotePath, False, False)
                     SFtpDisconnect()
@@ -1202,13 +1202,13 @@ Public Class Tools
             End If
 
             Select Case _mySettings.FtpProtocol
-                Case 0
+                Case FastDatabaseManagementSettings.PROTOCOL_FTP
                     FtpConnect(True, False)
                     If Not ftp.GetFile(myRemoteFile, myDestFile) Then
                         Throw New Exception(String.Format("System Error. Cannot download file from FTP server. Error={0}", ftp.LastReply))
                     End If
                     FtpDisconnect()
-                Case 1
+                Case FastDatabaseManagementSettings.PROTOCOL_SFTP
                     SFtpConnect(True, False)
                     If Not sftp.DownloadFileByName(myRemoteFile, myDestFile) Then
                         Throw New Exception(String.Format("System Error. Cannot download file from SFTP server."))
@@ -1254,11 +1254,11 @@ Public Class Tools
             End If
 
             Select Case _mySettings.FtpProtocol
-                Case 0
+                Case FastDatabaseManagementSettings.PROTOCOL_FTP
                     FtpConnect(True, False)
                     If Not (ftp.PutFile(mySourceFile, myRemoteFile)) Then Throw New Exception(String.Format("System Error. Cannot upload file to FTP server. Error={0}", ftp.LastReply))
                     FtpDisconnect()
-                Case 1
+                Case FastDatabaseManagementSettings.PROTOCOL_SFTP
                     SFtpConnect(True, False)
                     ' SFTP takes the remote path first. FTP PutFile above takes the local path
                     ' first.
@@ -1296,7 +1296,7 @@ Public Class Tools
         Dim bFileDeleted As Boolean = False
         Try
             Select Case _mySettings.FtpProtocol
-                Case 0
+                Case FastDatabaseManagementSettings.PROTOCOL_FTP
                     FtpConnect(False, False)
                     If Not ftp.DeleteRemoteFile(sRemoteFile) Then
                         ' Any reply containing 550 is taken to mean the file is already absent and
@@ -1311,7 +1311,7 @@ Public Class Tools
                     End If
                     FtpDisconnect()
                     Return bFileDeleted
-                Case 1
+                Case FastDatabaseManagementSettings.PROTOCOL_SFTP
                     SFtpConnect(False, False)
                     ' A file that is no longer on the server counts as deleted, as for FTP.
                     If Not sftp.RemoveFile(sRemoteFile) AndAlso sftp.GetFileSize32(sRemoteFile, False, False) >= 0 Then
@@ -1341,11 +1341,10 @@ Public Class Tools
         Try
             Dim sNewDirectory = UnixPath(sRemotePath)
             Select Case protocol
-                Case 0
+                Case FastDatabaseManagementSettings.PROTOCOL_FTP
                     FtpConnect(server, user, password, port, enableSsl, bLog)
                     If Not String.IsNullOrWhiteSpace(sNewDirectory) Then
-                        sNewDirectory = UnixPath(sNewDirectory)
-                        If Not ftp.ChangeRemoteDir(UnixPath(sNewDirectory)) Then
+                        If Not ftp.ChangeRemoteDir(sNewDirectory) Then
                             Throw New Exception(String.Format("System Error. Remote FTP path {0} does not exist.", sNewDirectory))
                         End If
                     End If
@@ -1357,7 +1356,7 @@ Public Class Tools
                         Next
                     End If
                     FtpDisconnect()
-                Case 1
+                Case FastDatabaseManagementSettings.PROTOCOL_SFTP
                     SFtpConnect(server, user, password, port, bLog)
                     Dim sHandle = sftp.OpenDir(sNewDirectory)
                     If String.IsNullOrEmpty(sHandle) Then Throw New Exception(String.Format("System Error. Remote SFTP path {0} does not exist", sNewDirectory))
@@ -1546,7 +1545,6 @@ Public Class Tools
         ss.Login = db.UserID
         ss.Password = db.ClearPassword
         ss.DatabaseName = "master"
-        ss.StatementTimeout = 0
         ss.StatementTimeout = 0
         Dim s As Server = New Server(ss)
         Dim timer As New Stopwatch

@@ -75,7 +75,7 @@ Partial Public Class frmSetup
         chkBackupSharedFolder.Text = String.Format("{0} {1}", cboMyMode.Text, My.Resources.SHARED_FOLDER)
         ' The mode is compared case-insensitively with MODE_RESTORE. Any other mode gets the
         ' upload layout and the format choice.
-        If cboMyMode.Text.ToString.ToUpper = My.Settings.MODE_RESTORE.ToUpper Then
+        If cboMyMode.Text.ToUpper = My.Settings.MODE_RESTORE.ToUpper Then
             chkFtpUpload.Text = My.Resources.FTP_DOWNLOAD
             chkFtpLeaveFiles.Visible = True
             chkKeepDownloadFiles.Visible = True

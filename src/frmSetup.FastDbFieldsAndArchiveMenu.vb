@@ -29,7 +29,7 @@ Partial Public Class frmSetup
         cboDatabaseName.Text = String.Empty
         cboAccpacDB_add.Tag = String.Empty
         cboAccpacDBRestoreAs.Text = String.Empty
-        cboFormat.Text = CInt(1)
+        cboFormat.Text = Dataset.DataFormat.CRLF
         lbFormat.Visible = False
         cboFormat.Visible = False
     End Sub
@@ -128,10 +128,8 @@ Partial Public Class frmSetup
     End Sub
 
     Private Sub LoadOrgs()
-        Dim hostWindow As IntPtr = IntPtr.Zero
-
         _orgs = New AccpacOrgs
-        _orgs.Open(hostWindow)
+        _orgs.Open(IntPtr.Zero)
 
         Dim accpacOrg As AccpacOrg = Nothing
         ' GetGE with an empty key begins at the first company. A return of 0 gives a record, 8
@@ -470,7 +468,7 @@ Partial Public Class frmSetup
     Private Sub BuildArchiveMenu()
         ArchiveToolStripMenuItem.DropDownItems.Clear()
 
-        If _mySettings.TargetFolder = Nothing Or _mySettings.TargetFolder = Nothing Then
+        If _mySettings.TargetFolder = Nothing Then
             'Do nothing.
         ElseIf Not Directory.Exists(_mySettings.TargetFolder) Then
             MsgBox(String.Format(My.Resources.ERROR_ARCHIVE_FOLDER_DOES_NOT_EXIST, _mySettings.TargetFolder), MsgBoxStyle.Exclamation, _mySettings.ProductName)

@@ -109,7 +109,7 @@ Partial Public Class frmSetup
             Dim objTaskDefinition As TaskDefinition = TaskService.Instance.NewTask()
 
             ' set the allowed task options
-            objTaskDefinition.RegistrationInfo.Description = (Application.ProductName)
+            objTaskDefinition.RegistrationInfo.Description = Application.ProductName
             ' Records the domain and user who created the task, as DOMAIN/user.
             objTaskDefinition.RegistrationInfo.Author = String.Format("{0}/{1}", Environment.UserDomainName, Environment.UserName)
 
@@ -179,7 +179,7 @@ Partial Public Class frmSetup
                 If Not .Connected Then
                     _myTools.LogIt(String.Format("Cannot connect to Scheduled Task Service. Error={0}", ex.Message), EventLogEntryType.Information)
                 Else
-                    _myTools.LogIt((String.Format("Cannot create Scheduled Task '{0}'. You may need to run {1} as 'Run as administrator in order to create a Scheduled Task.", txtTaskName.Text, Application.ProductName)), EventLogEntryType.Information)
+                    _myTools.LogIt(String.Format("Cannot create Scheduled Task '{0}'. You may need to run {1} as 'Run as administrator in order to create a Scheduled Task.", txtTaskName.Text, Application.ProductName), EventLogEntryType.Information)
                 End If
             End With
         End Try
@@ -281,12 +281,12 @@ Partial Public Class frmSetup
         ' option is hidden. Picking either one overwrites any port the user typed. Any other index
         ' leaves both controls unchanged.
         Select Case cboFtpProtocol.SelectedIndex
-            Case 0
+            Case FastDatabaseManagementSettings.PROTOCOL_FTP
                 chkFtpEnableSSL.Visible = True
-                txtFtpPort.Text = (My.Settings.DEFAULT_FTP_PORT)
-            Case 1
+                txtFtpPort.Text = My.Settings.DEFAULT_FTP_PORT
+            Case FastDatabaseManagementSettings.PROTOCOL_SFTP
                 chkFtpEnableSSL.Visible = False
-                txtFtpPort.Text = (My.Settings.DEFAULT_SFTP_PORT)
+                txtFtpPort.Text = My.Settings.DEFAULT_SFTP_PORT
         End Select
     End Sub
 

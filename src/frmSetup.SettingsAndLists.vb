@@ -463,7 +463,7 @@ Partial Public Class frmSetup
         End If
 
         ' --- Restore as DB
-        If cboMyMode.Text.ToString.ToUpper = My.Settings.MODE_RESTORE.ToUpper AndAlso
+        If cboMyMode.Text.ToUpper = My.Settings.MODE_RESTORE.ToUpper AndAlso
                 cboAccpacDBRestoreAs.Text = String.Empty Then
             ' The restore-as database is required only in restore mode, and the mode is compared
             ' in upper case.
